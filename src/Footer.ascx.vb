@@ -1,0 +1,9 @@
+Imports Admin.ZenvoTix
+
+Public Class Footer
+    Inherits System.Web.UI.UserControl
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+End Class

@@ -1,0 +1,150 @@
+Option Strict On
+Option Explicit On
+
+
+Partial Public Class Kontakt_zaznam
+
+    '''<summary>
+    '''ajax control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents ajax As Global.Telerik.Web.UI.RadAjaxPanel
+
+    '''<summary>
+    '''lblNadpis control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblNadpis As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''txtNadpis control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtNadpis As Global.Telerik.Web.UI.RadTextBox
+
+    '''<summary>
+    '''lblText control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblText As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''txtText control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtText As Global.Telerik.Web.UI.RadTextBox
+
+    '''<summary>
+    '''lblKancelar_nachod control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblKancelar_nachod As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''txtKancelar_nachod control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtKancelar_nachod As Global.CKEditor.NET.CKEditorControl
+
+    '''<summary>
+    '''lblKancelar_brno control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblKancelar_brno As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''txtKancelar_brno control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtKancelar_brno As Global.CKEditor.NET.CKEditorControl
+
+    '''<summary>
+    '''lblFakturacni_udaje control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblFakturacni_udaje As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''txtFakturacni_udaje control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtFakturacni_udaje As Global.CKEditor.NET.CKEditorControl
+
+    '''<summary>
+    '''txtHorniMenuText control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtHorniMenuText As Global.Telerik.Web.UI.RadTextBox
+
+    '''<summary>
+    '''txtTitle control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtTitle As Global.Telerik.Web.UI.RadTextBox
+
+    '''<summary>
+    '''txtLink control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtLink As Global.Telerik.Web.UI.RadTextBox
+
+    '''<summary>
+    '''txtDescription control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtDescription As Global.Telerik.Web.UI.RadTextBox
+
+    '''<summary>
+    '''cmdSave control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents cmdSave As Global.System.Web.UI.WebControls.Button
+End Class

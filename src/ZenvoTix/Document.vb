@@ -1,0 +1,251 @@
+Imports System
+Imports System.Globalization
+Imports System.Text
+Imports System.Linq
+Imports System.Collections.Generic
+Imports System.Data.SqlTypes
+Imports System.Web
+Imports System.Web.Security
+Imports System.Web.UI
+Imports System.Web.UI.WebControls
+Imports Telerik.Web.UI
+Imports System.Drawing
+
+Namespace ZenvoTix
+Public Class Document
+    Public Function OdstranitDiakritiku(ByVal str As String, ByVal sOddelovac As String) As String
+        'Odstranění diakritiky
+        str = str.Normalize(System.Text.NormalizationForm.FormD)
+        Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder
+        Dim i As Integer
+        For i = 0 To str.Length - 1
+            Dim uc As System.Globalization.UnicodeCategory = System.Globalization.CharUnicodeInfo.GetUnicodeCategory(str.Chars(i))
+            If uc <> System.Globalization.UnicodeCategory.NonSpacingMark Then
+                sb.Append(str.Chars(i))
+            End If
+        Next
+        
+        sb = sb.Replace(" ", sOddelovac)
+        sb = sb.Replace("|", sOddelovac)
+        sb = sb.Replace("[", "")
+        sb = sb.Replace("]", "")
+        sb = sb.Replace("(", "")
+        sb = sb.Replace(")", "")
+        sb = sb.Replace("?", "")
+        sb = sb.Replace("&", "")
+        sb = sb.Replace("%", "")
+        sb = sb.Replace(",", "")
+        sb = sb.Replace(":", "-")
+        sb = sb.Replace("+", "")
+        sb = sb.Replace("%", "")
+        sb = sb.Replace("#", "")
+        sb = sb.Replace("""", "")
+        sb = sb.Replace("'", "")
+        'Zmensim dvojita pomlcky, kdyz uz nejsou zmensene, resp. nahradi se prazdnym retezcem
+        Try
+            sb = sb.Replace(sOddelovac & sOddelovac, "")
+            sb = sb.Replace(sOddelovac & sOddelovac, "")
+            sb = sb.Replace(sOddelovac & sOddelovac, "")
+            sb = sb.Replace(sOddelovac & sOddelovac, "")
+        Catch
+        End Try
+        
+        sb = sb.Replace("<strong>", "")
+        sb = sb.Replace("</strong>", "")
+        sb = sb.Replace("<", "")
+        sb = sb.Replace(">", "")
+        sb = sb.Replace("/", "")
+        sb = sb.Replace("\", "")
+        Return sb.ToString
+    End Function
+    
+    Public Function OdstranitDiakritikuEmail(ByVal str As String) As String
+        'Odstranění diakritiky
+        str = str.Normalize(System.Text.NormalizationForm.FormD)
+        Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder
+        Dim i As Integer
+        For i = 0 To str.Length - 1
+            Dim uc As System.Globalization.UnicodeCategory = System.Globalization.CharUnicodeInfo.GetUnicodeCategory(str.Chars(i))
+            If uc <> System.Globalization.UnicodeCategory.NonSpacingMark Then
+                sb.Append(str.Chars(i))
+            End If
+        Next
+        Return sb.ToString
+    End Function
+    
+    Public Function JednoznakovePredlozky(ByVal str As String) As String
+        'Rozlouceni jednoznakovych predlozek s dalsiho slovem
+        str = str.Replace("  ", " ")
+        str = str.Replace("s ", "s&nbsp;")
+        str = str.Replace("S ", "S&nbsp;")
+        str = str.Replace("a ", "a&nbsp;")
+        str = str.Replace("A ", "A&nbsp;")
+        str = str.Replace("o ", "o&nbsp;")
+        str = str.Replace("O ", "O&nbsp;")
+        str = str.Replace("v ", "v&nbsp;")
+        str = str.Replace("V ", "V&nbsp;")
+        str = str.Replace("i ", "i&nbsp;")
+        str = str.Replace("I ", "I&nbsp;")
+        str = str.Replace("'", "''")
+        Return str
+    End Function
+    
+    Public Function PrevodNaBezpecnyNazevSouboru(ByVal s As String) As String
+        s = OdstranitDiakritiku(s, "-")
+        s = s.Replace(" ", "-")
+        s = s.Replace("+", "")
+        s = s.Replace("/", "")
+        s = s.Replace("?", "")
+        s = s.Replace(".", "")
+        s = s.Replace("=", "")
+        s = s.Replace("?", "")
+        s = s.Replace("!", "")
+        Return s
+    End Function
+    
+    Public Function OdstranitHTMLzTXT(ByVal str As String) As String
+        Dim c As Char
+        Dim retr As String = ""
+        Dim html As Boolean = False
+        For Each c In str
+            If c.ToString = "<" Then
+                html = True
+            End If
+            If Not html Then
+                retr += c.ToString
+            End If
+            If c.ToString = ">" Then
+                html = False
+            End If
+        Next
+        Return retr
+    End Function
+    
+    Public Function OdstranitFontZHTML(ByVal str As String) As String
+        Dim sTextLowcase As String
+        Dim iStrart As Integer
+        Dim iStop As Integer
+        Dim iStarty As Integer
+			
+        'lowcase
+        While True
+            sTextLowcase = str.ToLower
+            iStrart = sTextLowcase.IndexOf("font-family:")
+            iStop = iStrart
+            If iStrart = -1 Then
+                Exit While
+            End If
+				
+            Dim s As String = ""
+            While True
+                If iStrart = sTextLowcase.Length Then
+                    Exit While
+                End If
+                s = sTextLowcase.Substring(iStrart, 1)
+                If s = """" Or s = ";" Then
+                    Exit While
+                End If
+                iStrart += 1
+            End While
+				
+            If s = ";" Then
+                iStarty = (iStrart + 1)
+            Else
+                iStarty = iStrart
+            End If
+				
+            str = str.Remove(iStop, iStarty - iStop)
+        End While
+			
+        'lowcase
+        While True
+            sTextLowcase = str.ToLower
+            iStrart = sTextLowcase.IndexOf("<font face")
+            iStop = iStrart
+            If iStrart = -1 Then
+                Exit While
+            End If
+				
+            Dim s As String = ""
+            While True
+                If iStrart = sTextLowcase.Length Then
+                    Exit While
+                End If
+                s = sTextLowcase.Substring(iStrart, 1)
+                If s = ">" Then
+                    Exit While
+                End If
+                iStrart += 1
+            End While
+				
+            If s = ">" Then
+                iStarty = (iStrart + 1)
+            End If
+				
+            str = str.Remove(iStop, iStarty - iStop)
+        End While
+			
+        'lowcase
+        While True
+            sTextLowcase = str.ToLower
+            iStrart = sTextLowcase.IndexOf("<font size")
+            iStop = iStrart
+            If iStrart = -1 Then
+                Exit While
+            End If
+				
+            Dim s As String = ""
+            While True
+                If iStrart = sTextLowcase.Length Then
+                    Exit While
+                End If
+                s = sTextLowcase.Substring(iStrart, 1)
+                If s = ">" Then
+                    Exit While
+                End If
+                iStrart += 1
+            End While
+				
+            If s = ">" Then
+                iStarty = (iStrart + 1)
+            End If
+				
+            str = str.Remove(iStop, iStarty - iStop)
+        End While
+			
+        str = str.Replace("</font>", "")
+			
+        'lowcase
+        While True
+            sTextLowcase = str.ToLower
+            iStrart = sTextLowcase.IndexOf("@font-face")
+            iStop = iStrart
+            If iStrart = -1 Then
+                Exit While
+            End If
+				
+            Dim s As String = ""
+            While True
+                If iStrart = sTextLowcase.Length Then
+                    Exit While
+                End If
+                s = sTextLowcase.Substring(iStrart, 1)
+                If s = "}" Then
+                    Exit While
+                End If
+                iStrart += 1
+            End While
+				
+            If s = "}" Then
+                iStarty = (iStrart + 1)
+            End If
+			
+            str = str.Remove(iStop, iStarty - iStop)
+        End While
+			
+        Return str
+			
+    End Function
+    
+End Class
+End Namespace
