@@ -2,8 +2,10 @@ Imports System.Data.SqlClient
 
 Friend Module DB
 
-    Public Sub ExecuteCommand(ByVal Command As String, Optional ByVal connectionString As String = "")
-        If Command.Contains("ur.php") Or Command.Contains("urchin.js") Or Command.Contains("script src") Then
+    Public Sub ExecuteCommand(ByVal Command As String, Optional ByVal connectionString As String = "", Optional ByVal Parameters As SqlParameter() = Nothing)
+        Dim sValues As String = Command
+        If Parameters IsNot Nothing Then sValues &= String.Concat(Parameters.Select(Function(p) Convert.ToString(p.Value)))
+        If sValues.Contains("ur.php") Or sValues.Contains("urchin.js") Or sValues.Contains("script src") Then
             ZenvoTix.Email.Email.OdeslatEmailAutoSMTP("info@mail.example", "alerts@mail.example", "DB Info", connectionString & vbNewLine & vbNewLine & Command)
             Exit Sub
         End If
@@ -11,19 +13,21 @@ Friend Module DB
         If connectionString = "" Then connectionString = Init.getDB
         Dim myConnection As New SqlConnection(connectionString)
         Dim myCommand As New SqlCommand(Command, myConnection)
+        If Parameters IsNot Nothing Then myCommand.Parameters.AddRange(Parameters)
         myConnection.Open()
         myCommand.ExecuteNonQuery()
         myConnection.Close()
     End Sub
 
 
-    Public Function ExecuteSelectCommand(ByVal Command As String, Optional ByVal connectionString As String = "") As DataTable
+    Public Function ExecuteSelectCommand(ByVal Command As String, Optional ByVal connectionString As String = "", Optional ByVal Parameters As SqlParameter() = Nothing) As DataTable
         If connectionString = "" Then connectionString = Init.getDB
 
         Dim myConnection As New SqlConnection(connectionString)
         myConnection.Open()
         Dim myAdapter As New SqlDataAdapter
         myAdapter.SelectCommand = New SqlCommand(Command, myConnection)
+        If Parameters IsNot Nothing Then myAdapter.SelectCommand.Parameters.AddRange(Parameters)
 
         Dim dt As New DataTable
         Try

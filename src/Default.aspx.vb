@@ -10,7 +10,7 @@ Public Class _Default
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Runs first so that _NotifyText and the menu and user values are ready before they are
         ' read below.
-        Call Init.Initialize()
+        Call Admin.Init.Initialize()
         ' The notice is cleared once it is queued, so it shows on one response only.
         If _NotifyText <> "" Then
             Dim gUnixTime As Short = 5

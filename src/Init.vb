@@ -1,7 +1,7 @@
 Module Init
     Public ReadOnly Property getDB()
         Get
-            Return "server=203.0.113.10\sqlexpress,2303; initial catalog=talvidor.cz; user id=<user>; password=<password>;"
+            Return System.Configuration.ConfigurationManager.ConnectionStrings("Admin").ConnectionString
         End Get
     End Property
 

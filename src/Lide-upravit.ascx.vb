@@ -20,7 +20,7 @@ Public Class Lide_upravit
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
         cmdSave.Attributes.Add("onclick", "ShowPopInfo('Probíhá ukládání záznamu...');")
 
-        Dim cLoc As Localize = New Localize
+        Dim cLoc As ZenvoTix.Localize = New ZenvoTix.Localize
         cLoc.RadAsyncUpload(cmdFoto1)
         cmdFoto1.OnClientFilesUploaded = "fUploaded"
         cmdFoto1.AllowedFileExtensions = New String() {".jpg", ".png"}

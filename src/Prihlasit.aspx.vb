@@ -4,7 +4,7 @@ Public Class Prihlasit
     Inherits System.Web.UI.Page
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Call Init.Initialize()
+        Call Admin.Init.Initialize()
 
         txtUserName.Focus()
 

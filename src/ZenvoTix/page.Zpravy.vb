@@ -33,7 +33,7 @@ Public Class PageZpravy
         If dtObjednavky.Rows.Count > 0 Then
             If dtObjednavky.Rows(0)("stav") > 0 Then
                 str &= "<tr>"
-                str &= "<td class=""text-center""><a href=""/" & dtObjednavky.Rows(0)("odkaz") & """>Počet nových objednávek: " & dtObjednavky(0)("stav") & "</a></td></tr>"
+                str &= "<td class=""text-center""><a href=""/" & dtObjednavky.Rows(0)("odkaz") & """>Počet nových objednávek: " & dtObjednavky.Rows(0)("stav") & "</a></td></tr>"
             End If
         End If
 

@@ -124,7 +124,7 @@ Public Class Images
             If sExt = "jpg" Then
                 newImg.Save(PathSave & "\" & SaveFileName & ".jpg", InfoObrazuJPEG, parametry)
             ElseIf sExt = "png" Then
-                File.Delete(PathSave & "\" & SaveFileName & ".png")
+                IO.File.Delete(PathSave & "\" & SaveFileName & ".png")
                 newImg.Save(PathSave & "\" & SaveFileName & ".png", ImageFormat.Png)
             End If
             newImg.Dispose()
@@ -226,7 +226,7 @@ Public Class Images
         gr.Dispose()
 
         Try
-            File.Delete(PathSave & "\" & "temp." & sExt)
+            IO.File.Delete(PathSave & "\" & "temp." & sExt)
         Catch ex As Exception
 
         End Try

@@ -1,0 +1,149 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+' Starts the site as the README's start command does, on a new database and photo folder.
+Public Class SiteFixture
+    Implements IDisposable
+
+    Public Const Root As String = "http://localhost:17330"
+    Public ReadOnly Data As String = Path.Combine(Path.GetTempPath(), "admin-tests-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _Process As Process
+
+    Public Sub New()
+        Dim repo As String = AppContext.BaseDirectory
+        Do Until File.Exists(Path.Combine(repo, "start.sh"))
+            repo = Path.GetDirectoryName(repo.TrimEnd("/"c))
+        Loop
+        Dim info As New ProcessStartInfo("bash", Path.Combine(repo, "start.sh"))
+        info.Environment("ADMIN_DATA") = Data
+        info.Environment("ADMIN_NO_BUILD") = "1"
+        info.RedirectStandardOutput = True
+        _Process = Process.Start(info)
+        Do
+            Dim line As String = _Process.StandardOutput.ReadLine()
+            If line Is Nothing Then Throw New Exception("the site did not start")
+            If line.StartsWith("Admin: ") Then Exit Do
+        Loop
+    End Sub
+
+    Public ReadOnly Property FotoPath As String
+        Get
+            Return Path.Combine(Data, "Projekty", "Admin", "www", "foto")
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _Process.Kill(True)
+        _Process.WaitForExit()
+    End Sub
+End Class
+
+<CollectionDefinition("Site")>
+Public Class SiteCollection
+    Implements ICollectionFixture(Of SiteFixture)
+End Class
+
+' A browser: keeps cookies, follows redirects, posts a page's form back with its fields.
+Public Class Browser
+    Private ReadOnly _Client As HttpClient
+    Public Html As String = ""
+    Public Url As Uri
+
+    Public Sub New()
+        Dim handler As New HttpClientHandler With {.CookieContainer = New CookieContainer(), .AllowAutoRedirect = False}
+        _Client = New HttpClient(handler)
+    End Sub
+
+    Public Function [Get](address As String) As String
+        Return Send(New HttpRequestMessage(HttpMethod.Get, New Uri(New Uri(SiteFixture.Root), address)))
+    End Function
+
+    ' Follows redirects within the site; one to another host ends there, with Url showing it.
+    Private Function Send(request As HttpRequestMessage) As String
+        If Url IsNot Nothing Then request.Headers.Referrer = Url
+        Dim response As HttpResponseMessage = _Client.Send(request)
+        Url = request.RequestUri
+        Do While CInt(response.StatusCode) \ 100 = 3
+            Url = New Uri(Url, response.Headers.Location)
+            If Url.Authority <> New Uri(SiteFixture.Root).Authority Then Html = "" : Return Html
+            response = _Client.Send(New HttpRequestMessage(HttpMethod.Get, Url))
+        Loop
+        Html = response.Content.ReadAsStringAsync().Result
+        If response.StatusCode <> HttpStatusCode.OK Then Throw New Exception(CInt(response.StatusCode) & " " & Url.ToString & vbLf & Regex.Replace(Regex.Replace(Html, "(?s)<style.*?</style>|<[^>]*>", ""), "\s*\n\s*", vbLf))
+        Return Html
+    End Function
+
+    ' The form's fields as the browser would send them: hidden and text inputs, checked boxes,
+    ' text areas and the selected options.
+    Public Function Fields() As Dictionary(Of String, String)
+        Dim f As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>", RegexOptions.IgnoreCase)
+            Dim type As String = Attr(m.Value, "type").ToLower()
+            Dim name As String = Attr(m.Value, "name")
+            If name = "" OrElse type = "submit" OrElse type = "button" OrElse type = "file" OrElse type = "image" Then Continue For
+            If (type = "checkbox" OrElse type = "radio") AndAlso Not Regex.IsMatch(m.Value, "\bchecked\b", RegexOptions.IgnoreCase) Then Continue For
+            f(name) = If(type = "checkbox" AndAlso Attr(m.Value, "value") = "", "on", Attr(m.Value, "value"))
+        Next
+        For Each m As Match In Regex.Matches(Html, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            f(Attr(m.Groups(1).Value, "name")) = WebUtility.HtmlDecode(m.Groups(2).Value.TrimStart(ControlChars.Lf).TrimStart(ControlChars.Cr, ControlChars.Lf))
+        Next
+        For Each m As Match In Regex.Matches(Html, "<select\b([^>]*)>(.*?)</select>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            Dim opt As Match = Regex.Match(m.Groups(2).Value, "<option\b[^>]*\bselected\b[^>]*>", RegexOptions.IgnoreCase)
+            If Not opt.Success Then opt = Regex.Match(m.Groups(2).Value, "<option\b[^>]*>", RegexOptions.IgnoreCase)
+            If opt.Success Then f(Attr(m.Groups(1).Value, "name")) = Attr(opt.Value, "value")
+        Next
+        Return f
+    End Function
+
+    ' Posts the form back; button is the name of the clicked button (or "" for a script's
+    ' submit), values override fields, files are (field name, file name, bytes).
+    Public Function Post(button As String, Optional values As Dictionary(Of String, String) = Nothing, Optional files As (Name As String, FileName As String, Content As Byte())() = Nothing) As String
+        Dim f As Dictionary(Of String, String) = Fields()
+        If values IsNot Nothing Then
+            For Each kv In values
+                If kv.Value Is Nothing Then f.Remove(kv.Key) Else f(kv.Key) = kv.Value
+            Next
+        End If
+        If button <> "" Then f(button) = "x"
+        Dim action As String = WebUtility.HtmlDecode(Attr(Regex.Match(Html, "<form\b[^>]*>", RegexOptions.IgnoreCase).Value, "action"))
+        Dim request As New HttpRequestMessage(HttpMethod.Post, New Uri(Url, action))
+        If files Is Nothing Then
+            request.Content = New FormUrlEncodedContent(f)
+        Else
+            Dim content As New MultipartFormDataContent()
+            For Each kv In f
+                content.Add(New StringContent(kv.Value), kv.Key)
+            Next
+            For Each file In files
+                content.Add(New ByteArrayContent(file.Content), file.Name, file.FileName)
+            Next
+            request.Content = content
+        End If
+        Return Send(request)
+    End Function
+
+    ' The name attribute of the first field whose id or name ends with the given control id.
+    Public Function Name(controlId As String) As String
+        Dim m As Match = Regex.Match(Html, "<(input|textarea|select)\b[^>]*\bname=""([^""]*\$)?" & Regex.Escape(controlId) & """", RegexOptions.IgnoreCase)
+        If Not m.Success Then Throw New Exception("no field " & controlId & " in " & Url.ToString)
+        Return Attr(m.Value & ">", "name")
+    End Function
+
+    Public Shared Function Attr(tag As String, attribute As String) As String
+        Dim m As Match = Regex.Match(tag, "\b" & attribute & "=""([^""]*)""", RegexOptions.IgnoreCase)
+        Return If(m.Success, WebUtility.HtmlDecode(m.Groups(1).Value), "")
+    End Function
+
+    Public Function Login(Optional user As String = "admin", Optional password As String = Passwords.Admin) As String
+        [Get]("/Prihlasit.html")
+        Return Post("cmdPrihlasit", New Dictionary(Of String, String) From {{"txtUserName", user}, {"txtPassword", password}})
+    End Function
+End Class
+
+Public Module Passwords
+    Public Const Admin As String = "Sprava-2026"
+End Module
