@@ -78,9 +78,10 @@ Public Class ShellTests
         Assert.Contains("Angličtina", b.Html)
         Assert.Equal("", b.Fields()("ctl00$txtNadpis"))
         Assert.Contains(">Vítejte</span>", b.Html)
-        b.Post("ctl00$cmdSave", New Dictionary(Of String, String) From {{"ctl00$txtNadpis", "Welcome"}, {"ctl00$txtLink", "Home"}})
+        ' The Czech page holds the address "Domu" already, so the English one gets a suffix.
+        b.Post("ctl00$cmdSave", New Dictionary(Of String, String) From {{"ctl00$txtNadpis", "Welcome"}, {"ctl00$txtLink", "Domu"}})
         Assert.Equal("Welcome", b.Fields()("ctl00$txtNadpis"))
-        Assert.Equal("Home", b.Fields()("ctl00$txtLink"))
+        Assert.Equal("Domu-1", b.Fields()("ctl00$txtLink"))
 
         b.Get("/ChangeLanguage.aspx?lang=cz")
         Assert.Contains("Čeština", b.Html)

@@ -147,3 +147,47 @@ End Class
 Public Module Passwords
     Public Const Admin As String = "Sprava-2026"
 End Module
+
+' A small valid PNG picture for uploads.
+Public Module Pictures
+    Public Function Png(width As Integer, height As Integer) As Byte()
+        Dim raw As New IO.MemoryStream()
+        For y As Integer = 0 To height - 1
+            raw.WriteByte(0)
+            For x As Integer = 0 To width - 1
+                raw.Write({CByte(x Mod 256), CByte(y Mod 256), 128}, 0, 3)
+            Next
+        Next
+        Dim packed As New IO.MemoryStream()
+        Using z As New IO.Compression.ZLibStream(packed, IO.Compression.CompressionLevel.Optimal, True)
+            z.Write(raw.ToArray(), 0, CInt(raw.Length))
+        End Using
+        Dim result As New IO.MemoryStream()
+        result.Write({137, 80, 78, 71, 13, 10, 26, 10}, 0, 8)
+        Dim header As Byte() = {0, 0, 0, 0, 0, 0, 0, 0, 8, 2, 0, 0, 0}
+        BigEndian(CUInt(width)).CopyTo(header, 0)
+        BigEndian(CUInt(height)).CopyTo(header, 4)
+        Chunk(result, "IHDR", header)
+        Chunk(result, "IDAT", packed.ToArray())
+        Chunk(result, "IEND", {})
+        Return result.ToArray()
+    End Function
+
+    Private Function BigEndian(value As UInteger) As Byte()
+        Return {CByte((value >> 24) And 255), CByte((value >> 16) And 255), CByte((value >> 8) And 255), CByte(value And 255)}
+    End Function
+
+    Private Sub Chunk(png As IO.Stream, type As String, data As Byte())
+        Dim typed As Byte() = Text.Encoding.ASCII.GetBytes(type).Concat(data).ToArray()
+        Dim crc As UInteger = &HFFFFFFFFUI
+        For Each b As Byte In typed
+            crc = crc Xor b
+            For k As Integer = 1 To 8
+                crc = If((crc And 1UI) <> 0, (crc >> 1) Xor &HEDB88320UI, crc >> 1)
+            Next
+        Next
+        png.Write(BigEndian(CUInt(data.Length)), 0, 4)
+        png.Write(typed, 0, typed.Length)
+        png.Write(BigEndian(crc Xor &HFFFFFFFFUI), 0, 4)
+    End Sub
+End Module
