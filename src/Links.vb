@@ -127,7 +127,7 @@ Module Links
         Dim sPocitadlo As Int16 = 1
         Dim sNovyLink As String = sLink
 
-        sDtM = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
+        sDtM = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND rocnikid = 0 AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
         Do While True
             Dim sDt As DataTable
             If sDtM.Rows.Count > 0 Then
@@ -211,7 +211,7 @@ Module Links
     End Sub
 
     Public Sub LoadLink(ByVal iStrankaID As Integer, ByVal iZaznamID As Short, ByRef sTitle As String, ByRef sLink As String, Optional ByRef sTopMenuText As String = "", Optional ByRef sDescription As String = "", Optional ByRef sH1 As String = "")
-        Dim sDtM As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
+        Dim sDtM As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND rocnikid = 0 AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
         If sDtM.Rows.Count = 0 Then Exit Sub
 
         sTitle = sDtM.Rows(0).Item("titulek")

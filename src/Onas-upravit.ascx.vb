@@ -26,7 +26,7 @@ Partial Public Class Onas_Upravit
 
 
         ' Page info
-        cTitle._Nadpis("Aktuality")
+        cTitle._Nadpis("O nás")
 
         ' Obrázky
         ' Localizace

@@ -324,7 +324,7 @@ Public Class Projekt_upravit
             Dim iSort As Int16 = 0
 
             ' Zjištění se má záznam vloží na začátek, nebo na konec
-            Dim table2 As DataTable = DB.ExecuteSelectCommand("SELECT max(sort) FROM " & sTableFoto & " WHERE zaznamid = " & sID, "")
+            Dim table2 As DataTable = DB.ExecuteSelectCommand("SELECT max(sort) FROM " & sTableFoto & " WHERE projektid = " & sID, "")
 
             ' When no photos exist, MAX returns NULL, the conversion throws and sort starts at 1.
             Try

@@ -30,8 +30,8 @@ Public Class Projekty_foto_odstranit
     End Sub
 
     Private Function JeVeSlozce(ByVal sZaklad As String, ByVal sCesta As String) As Boolean
-        Dim sBase = IO.Path.GetFullPath(sZaklad).TrimEnd("\"c) & "\"
-        Dim sFull = IO.Path.GetFullPath(sCesta).TrimEnd("\"c) & "\"
+        Dim sBase = IO.Path.GetFullPath(sZaklad).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
+        Dim sFull = IO.Path.GetFullPath(sCesta).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         Return sFull.Length > sBase.Length AndAlso sFull.StartsWith(sBase, StringComparison.OrdinalIgnoreCase)
     End Function
 

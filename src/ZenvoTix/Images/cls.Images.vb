@@ -13,6 +13,9 @@ Public Class Images
                         ByVal lKvalita As Integer, Optional ByVal sExt As String = "jpg")
 
         Path = Path.Replace("\\", "\")
+        ' libgdiplus opens and saves files by their native path, which MONO_IOMAP does not map.
+        Dim sep As String = IO.Path.DirectorySeparatorChar
+        Path = Path.Replace("\", sep) : PathSave = PathSave.Replace("\", sep)
         sExt = sExt.Replace(".", "")
         sExt = sExt.ToLower
         OriginalFile = OriginalFile.ToLower
@@ -21,7 +24,7 @@ Public Class Images
 
         If iWidth = 0 Then
             Dim obrP As Bitmap
-            obrP = New Bitmap(Path & "\" & OriginalFile)
+            obrP = New Bitmap(Path & sep & OriginalFile)
             Dim width, height As Integer
             width = obrP.Width
             height = obrP.Height
@@ -38,7 +41,7 @@ Public Class Images
 
             obrP.Dispose()
 
-            obrazek = New Bitmap(Path & "\" & OriginalFile)
+            obrazek = New Bitmap(Path & sep & OriginalFile)
             Dim newImg As Bitmap
             Dim newGr1 As Graphics = Graphics.FromImage(obrazek)
             newImg = New Bitmap(obrazek, newSize1)
@@ -64,20 +67,20 @@ Public Class Images
             newGr1.Dispose()
 
             If sExt = "jpg" Then
-                newImg.Save(PathSave & "\" & SaveFileName & ".jpg", InfoObrazuJPEG, parametry)
+                newImg.Save(PathSave & sep & SaveFileName & ".jpg", InfoObrazuJPEG, parametry)
             ElseIf sExt = "png" Then
-                newImg.Save(PathSave & "\" & SaveFileName & ".png", ImageFormat.Png)
+                newImg.Save(PathSave & sep & SaveFileName & ".png", ImageFormat.Png)
             End If
             newImg.Dispose()
         End If
 
         If iHeight = 0 Then
             Dim obrP As Bitmap
-            Dim Original As String = Path & "\" & OriginalFile
+            Dim Original As String = Path & sep & OriginalFile
             obrP = New Bitmap(Original)
 
             Dim obr As Bitmap
-            obr = New Bitmap(Path & "\" & OriginalFile)
+            obr = New Bitmap(Path & sep & OriginalFile)
             Dim width, height As Integer
             width = obr.Width
             height = obr.Height
@@ -95,7 +98,7 @@ Public Class Images
             Dim obrazek As Bitmap
             Dim newSize1 As New Size(iWidth, vel1)
 
-            obrazek = New Bitmap(Path & "\" & OriginalFile)
+            obrazek = New Bitmap(Path & sep & OriginalFile)
             Dim newImg As Bitmap
             Dim newGr1 As Graphics = Graphics.FromImage(obrazek)
             newImg = New Bitmap(obrazek, newSize1)
@@ -122,24 +125,24 @@ Public Class Images
             obrP.Dispose()
 
             If sExt = "jpg" Then
-                newImg.Save(PathSave & "\" & SaveFileName & ".jpg", InfoObrazuJPEG, parametry)
+                newImg.Save(PathSave & sep & SaveFileName & ".jpg", InfoObrazuJPEG, parametry)
             ElseIf sExt = "png" Then
-                IO.File.Delete(PathSave & "\" & SaveFileName & ".png")
-                newImg.Save(PathSave & "\" & SaveFileName & ".png", ImageFormat.Png)
+                IO.File.Delete(PathSave & sep & SaveFileName & ".png")
+                newImg.Save(PathSave & sep & SaveFileName & ".png", ImageFormat.Png)
             End If
             newImg.Dispose()
         End If
 
         If iWidth > 0 And iHeight > 0 Then
             Dim obrP As Bitmap
-            Dim Original As String = Path & "\" & OriginalFile
+            Dim Original As String = Path & sep & OriginalFile
             obrP = New Bitmap(Original)
             obrP.Dispose()
 
             Dim obrazek As Bitmap
             Dim newSize1 As New Size(iWidth, iHeight)
 
-            obrazek = New Bitmap(Path & "\" & OriginalFile)
+            obrazek = New Bitmap(Path & sep & OriginalFile)
             Dim newImg As Bitmap
             Dim newGr1 As Graphics = Graphics.FromImage(obrazek)
             newImg = New Bitmap(obrazek, newSize1)
@@ -165,9 +168,9 @@ Public Class Images
             newGr1.Dispose()
 
             If sExt = "jpg" Then
-                newImg.Save(PathSave & "\" & SaveFileName & ".jpg", InfoObrazuJPEG, parametry)
+                newImg.Save(PathSave & sep & SaveFileName & ".jpg", InfoObrazuJPEG, parametry)
             ElseIf sExt = "png" Then
-                newImg.Save(PathSave & "\" & SaveFileName & ".png", ImageFormat.Png)
+                newImg.Save(PathSave & sep & SaveFileName & ".png", ImageFormat.Png)
             End If
             newImg.Dispose()
         End If

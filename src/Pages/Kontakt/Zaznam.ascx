@@ -1,0 +1,42 @@
+<%@ Control AutoEventWireup="false" Inherits="Admin.Kontakt_zaznam" %>
+<telerik:RadAjaxPanel ID="ajax" runat="server">
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">Nadpis</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><telerik:RadTextBox ID="txtNadpis" runat="server" /><asp:Label ID="lblNadpis" runat="server" CssClass="label-localize" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">Text</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><telerik:RadTextBox ID="txtText" runat="server" TextMode="MultiLine" /><asp:Label ID="lblText" runat="server" CssClass="label-localize" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">Kancelář Náchod</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><CKEditor:CKEditorControl ID="txtKancelar_nachod" runat="server" /><asp:Label ID="lblKancelar_nachod" runat="server" CssClass="label-localize" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">Kancelář Brno</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><CKEditor:CKEditorControl ID="txtKancelar_brno" runat="server" /><asp:Label ID="lblKancelar_brno" runat="server" CssClass="label-localize" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">Fakturační údaje</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><CKEditor:CKEditorControl ID="txtFakturacni_udaje" runat="server" /><asp:Label ID="lblFakturacni_udaje" runat="server" CssClass="label-localize" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">Text v horním menu</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><telerik:RadTextBox ID="txtHorniMenuText" runat="server" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">SEO titulek</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><telerik:RadTextBox ID="txtTitle" runat="server" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">SEO odkaz</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><telerik:RadTextBox ID="txtLink" runat="server" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-4 col-lg-3 form-caption">SEO popis</div>
+        <div class="col-xs-12 col-md-8 col-lg-9 form-field"><telerik:RadTextBox ID="txtDescription" runat="server" TextMode="MultiLine" /></div>
+    </div>
+    <div class="row">
+        <div class="col-xs-12 col-md-8 col-lg-9 offset-md-4 offset-lg-3 form-controls"><asp:Button ID="cmdSave" runat="server" Text="Uložit" AccessKey="S" CssClass="btn btn-primary" /></div>
+    </div>
+</telerik:RadAjaxPanel>
