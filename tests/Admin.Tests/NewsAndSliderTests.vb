@@ -266,7 +266,7 @@ Public Class NewsAndSliderTests
         Dim row As String = Regex.Match(b.Html, "<tr id=""sort" & id & """>.*?</tr>", RegexOptions.Singleline).Value
         Assert.Contains(heading & " změna", row)
         Assert.Contains("label-red", row)
-        Assert.Matches("24\D+2025|12\D+24\D+2025", row)
+        Assert.Matches("(24\D+12|12\D+24)\D+2025", row)
         b.Get("/id-" & id & "/Aktuality-upravit.html")
         Assert.False(b.Fields().ContainsKey("ctl00$chkZobrazit"))
         Assert.Equal("8", b.Fields()("ctl00$ddFoto_umisteni"))
