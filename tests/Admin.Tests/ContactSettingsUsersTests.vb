@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
-Imports Microsoft.Data.Sqlite
 Imports Xunit
 
 ' Issue 8: the contact page, the people list, settings, messages and users.
@@ -12,34 +11,12 @@ Public Class ContactSettingsUsersTests
         _Site = site
     End Sub
 
-    ' No page writes messages or creates users, so those rows go straight into the site's database.
-    Private Function Sql(command As String, ParamArray values As Object()) As Object
-        Using c As New SqliteConnection("Data Source=" & Path.Combine(_Site.Data, "admin.db") & ";Pooling=False;Default Timeout=10")
-            c.Open()
-            Using cmd As SqliteCommand = c.CreateCommand()
-                cmd.CommandText = command
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("$p" & i, values(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Function NewUser(name As String, password As String) As String
-        Return CStr(Sql("INSERT INTO ""users.list"" (name, username, password) VALUES ($p0, $p1, $p2); SELECT last_insert_rowid();", name & " Novak", name, password))
+        Return CStr(_Site.Sql("INSERT INTO ""users.list"" (name, username, password) VALUES ($p0, $p1, $p2); SELECT last_insert_rowid();", name & " Novak", name, password))
     End Function
 
     Private Shared Function Unique() As String
         Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function Values(ParamArray pairs As String()) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To pairs.Length - 1 Step 2
-            d(pairs(i)) = pairs(i + 1)
-        Next
-        Return d
     End Function
 
     ' The people list row (its record id and its html) that shows the given text.
@@ -277,14 +254,14 @@ Public Class ContactSettingsUsersTests
     <Fact>
     Public Sub MessagesAreListedAndThenCountAsRead()
         Dim subject As String = "Dotaz " & Unique()
-        Dim id As Object = Sql("INSERT INTO ""nastaveni.zpravy"" (typ, stav, datum, nadpis, popis, odkaz) VALUES (0, 0, $p0, $p1, 'Prosím o nabídku', '/Kontakt.html'); SELECT last_insert_rowid();", DateTime.Now.Ticks, subject)
-        Sql("INSERT INTO ""nastaveni.zpravy"" (typ, stav, odkaz) VALUES (2, 3, 'Objednavky.html')")
+        Dim id As Object = _Site.Sql("INSERT INTO ""nastaveni.zpravy"" (typ, stav, datum, nadpis, popis, odkaz) VALUES (0, 0, $p0, $p1, 'Prosím o nabídku', '/Kontakt.html'); SELECT last_insert_rowid();", DateTime.Now.Ticks, subject)
+        _Site.Sql("INSERT INTO ""nastaveni.zpravy"" (typ, stav, odkaz) VALUES (2, 3, 'Objednavky.html')")
         Dim b As New Browser
         b.Login()
         b.Get("/Zpravy.html")
         Assert.Contains("<strong>" & subject & "</strong><br/>Prosím o nabídku<br/><a href=""/Kontakt.html"">Zobrazit více informací</a>", b.Html)
         Assert.Contains("<a href=""/Objednavky.html"">Počet nových objednávek: 3</a>", b.Html)
-        Assert.Equal(1L, Sql("SELECT stav FROM ""nastaveni.zpravy"" WHERE id = $p0", id))
+        Assert.Equal(1L, _Site.Sql("SELECT stav FROM ""nastaveni.zpravy"" WHERE id = $p0", id))
 
         b.Get("/Zpravy.html")
         Assert.Contains(subject, b.Html)

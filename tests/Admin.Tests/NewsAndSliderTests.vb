@@ -11,33 +11,6 @@ Public Class NewsAndSliderTests
         _Site = site
     End Sub
 
-    ' DirectoryDelete leaves files younger than one second, so a delete waits that long after an upload.
-    Private Shared Sub WaitForFilesToAge()
-        Threading.Thread.Sleep(1100)
-    End Sub
-
-    Private Shared Function Unique(prefix As String) As String
-        Return prefix & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function Values(ParamArray pairs As String()) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To pairs.Length - 1 Step 2
-            d(pairs(i)) = pairs(i + 1)
-        Next
-        Return d
-    End Function
-
-    ' The id of the list row (tr or li id "sort{id}") that shows the text, or 0.
-    Private Shared Function RowId(html As String, text As String) As Integer
-        Dim m As Match = Regex.Match(html, "<tr id=""sort(\d+)"">(?:(?!</tr>).)*?" & Regex.Escape(text), RegexOptions.Singleline)
-        Return If(m.Success, CInt(m.Groups(1).Value), 0)
-    End Function
-
-    Private Shared Function RowIds(html As String, tag As String) As List(Of Integer)
-        Return Regex.Matches(html, "<" & tag & " id=""sort(\d+)""").Select(Function(m) CInt(m.Groups(1).Value)).ToList()
-    End Function
-
     Private Shared Function PngWidth(file As String) As Integer
         Dim bytes As Byte() = IO.File.ReadAllBytes(file)
         Return (CInt(bytes(16)) << 24) Or (CInt(bytes(17)) << 16) Or (CInt(bytes(18)) << 8) Or bytes(19)

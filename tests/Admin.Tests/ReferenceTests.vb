@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Net
 Imports System.Text.RegularExpressions
-Imports Microsoft.Data.Sqlite
 Imports Xunit
 
 ' Issue 6: references (Reference) and their categories.
@@ -13,48 +12,8 @@ Public Class ReferenceTests
         _Site = site
     End Sub
 
-    ' DirectoryDelete leaves files younger than one second, so a delete waits that long after an upload.
-    Private Shared Sub WaitForFilesToAge()
-        Threading.Thread.Sleep(1100)
-    End Sub
-
-    Private Shared Function Unique(prefix As String) As String
-        Return prefix & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function Values(ParamArray pairs As String()) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To pairs.Length - 1 Step 2
-            d(pairs(i)) = pairs(i + 1)
-        Next
-        Return d
-    End Function
-
-    ' The id of the table row "sort{id}" that shows the text, or 0.
-    Private Shared Function RowId(html As String, text As String) As Integer
-        Dim m As Match = Regex.Match(html, "<tr id=""sort(\d+)"">(?:(?!</tr>).)*?" & Regex.Escape(text), RegexOptions.Singleline)
-        Return If(m.Success, CInt(m.Groups(1).Value), 0)
-    End Function
-
-    Private Shared Function RowIds(html As String, tag As String) As List(Of Integer)
-        Return Regex.Matches(html, "<" & tag & " id=""sort(\d+)""").Select(Function(m) CInt(m.Groups(1).Value)).ToList()
-    End Function
-
     Private Shared Function Upload(field As String, ParamArray names As String()) As (String, String, Byte())()
         Return names.Select(Function(n) (field, n, Pictures.Png(120, 90))).ToArray()
-    End Function
-
-    Private Function Sql(command As String, ParamArray values As Object()) As Object
-        Using c As New SqliteConnection("Data Source=" & Path.Combine(_Site.Data, "admin.db") & ";Pooling=False;Default Timeout=10")
-            c.Open()
-            Using cmd As SqliteCommand = c.CreateCommand()
-                cmd.CommandText = command
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("$p" & i, values(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
     End Function
 
     Private Function NewCategory(b As Browser, heading As String, Optional seoTitle As String = "") As Integer
@@ -198,8 +157,8 @@ Public Class ReferenceTests
         Assert.Equal("Nase-reference", f("ctl00$txtLink"))
         Assert.Equal("Seznam popis", f("ctl00$txtDescription"))
 
-        Assert.Equal(1L, Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE strankaid = 200 AND zaznamid = 0 AND rocnikid = 0 AND titulek = 'Seznam titulek'"))
-        Assert.Equal(0L, Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE rocnikid <> 0 AND titulek = 'Seznam titulek'"))
+        Assert.Equal(1L, _Site.Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE strankaid = 200 AND zaznamid = 0 AND rocnikid = 0 AND titulek = 'Seznam titulek'"))
+        Assert.Equal(0L, _Site.Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE rocnikid <> 0 AND titulek = 'Seznam titulek'"))
         b.Get("/id-" & kat & "/Reference-kategorie-upravit.html")
         Assert.Equal("Kategorie titulek", b.Fields()("ctl00$txtTitle"))
     End Sub
@@ -371,7 +330,7 @@ Public Class ReferenceTests
         Assert.Equal("/id-" & kat & "/Reference-seznam.html", b.Url.AbsolutePath)
         Assert.Contains("ShowNotify('Reference je odstraněná.', 5, 0);", b.Html)
         Assert.Equal(0, RowId(b.Html, heading))
-        Assert.Equal(0L, Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE strankaid = 200 AND zaznamid = $p0", id))
+        Assert.Equal(0L, _Site.Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE strankaid = 200 AND zaznamid = $p0", id))
     End Sub
 
     ' The sort postback does not redirect; the combo, filled on every load, must not list its

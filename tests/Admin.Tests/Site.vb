@@ -3,6 +3,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
+Imports Microsoft.Data.Sqlite
 Imports Xunit
 
 ' Starts the site as the README's start command does, on a new database and photo folder.
@@ -35,6 +36,20 @@ Public Class SiteFixture
             Return Path.Combine(Data, "Projekty", "Admin", "www", "foto")
         End Get
     End Property
+
+    ' Runs SQL on the site's database directly, for rows that no page writes.
+    Public Function Sql(command As String, ParamArray values As Object()) As Object
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(Data, "admin.db") & ";Pooling=False;Default Timeout=10")
+            c.Open()
+            Using cmd As SqliteCommand = c.CreateCommand()
+                cmd.CommandText = command
+                For i As Integer = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("$p" & i, values(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _Process.Kill(True)
@@ -143,6 +158,38 @@ Public Class Browser
         Return Post("cmdPrihlasit", New Dictionary(Of String, String) From {{"txtUserName", user}, {"txtPassword", password}})
     End Function
 End Class
+
+' What the tests of the sections share.
+Public Module Forms
+    Public Function Values(ParamArray pairs As String()) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            d(pairs(i)) = pairs(i + 1)
+        Next
+        Return d
+    End Function
+
+    ' A unique heading, so that a test finds its own rows among those of other tests.
+    Public Function Unique(prefix As String) As String
+        Return prefix & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    ' DirectoryDelete leaves files younger than one second, so a delete waits that long after an upload.
+    Public Sub WaitForFilesToAge()
+        Threading.Thread.Sleep(1100)
+    End Sub
+
+    ' The id of the table row "sort{id}" that shows the text, or 0.
+    Public Function RowId(html As String, text As String) As Integer
+        Dim m As Match = Regex.Match(html, "<tr id=""sort(\d+)"">(?:(?!</tr>).)*?" & Regex.Escape(text), RegexOptions.Singleline)
+        Return If(m.Success, CInt(m.Groups(1).Value), 0)
+    End Function
+
+    ' The ids of the rows or items "sort{id}" in their order.
+    Public Function RowIds(html As String, tag As String) As List(Of Integer)
+        Return Regex.Matches(html, "<" & tag & " id=""sort(\d+)""").Select(Function(m) CInt(m.Groups(1).Value)).ToList()
+    End Function
+End Module
 
 Public Module Passwords
     Public Const Admin As String = "Sprava-2026"
