@@ -170,7 +170,7 @@ Public Class ContactSettingsUsersTests
         ' Dragging the subheading to the top: the script posts all row ids in their new order.
         rows.Remove("sort" & subheading)
         rows.Insert(0, "sort" & subheading)
-        b.Post("", Values("__EVENTTARGET", "ajaxSort", b.Name("hSort"), String.Join(",", rows)))
+        b.Reorder(rows.ToArray())
         b.Get("/Lide-seznam.html")
         Assert.Equal(rows, order())
     End Sub

@@ -170,7 +170,7 @@ Public Class NewsAndSliderTests
         Dim d As Integer = NewSlide(b, Unique("C"))
         b.Get("/Uvodni-strana-slider.html")
         Assert.Contains("SortTable();", b.Html)
-        b.Post("", Values("__EVENTTARGET", "ajaxSort", b.Name("hSort"), "sort" & d & ",sort" & a & ",sort" & c))
+        b.Reorder("sort" & d, "sort" & a, "sort" & c)
         b.Get("/Uvodni-strana-slider.html")
         Assert.Equal({d, a, c}, RowIds(b.Html, "tr").Where(Function(i) i = a OrElse i = c OrElse i = d).ToArray())
     End Sub
@@ -352,7 +352,7 @@ Public Class NewsAndSliderTests
         b.Get("/id-" & id & "/Aktuality-upravit.html")
         b.Post("", Nothing, {("ctl00$cmdFoto", "p1.png", Pictures.Png(50, 50)), ("ctl00$cmdFoto", "p2.png", Pictures.Png(50, 50)), ("ctl00$cmdFoto", "p3.png", Pictures.Png(50, 50))})
         Dim p = RowIds(b.Html, "li")
-        b.Post("", Values("__EVENTTARGET", "ajaxSort", b.Name("hSort"), "sort" & p(2) & ",sort" & p(0) & ",sort" & p(1)))
+        b.Reorder("sort" & p(2), "sort" & p(0), "sort" & p(1))
         b.Get("/id-" & id & "/Aktuality-upravit.html")
         Assert.Equal({p(2), p(0), p(1)}, RowIds(b.Html, "li").ToArray())
     End Sub
@@ -459,7 +459,7 @@ Public Class NewsAndSliderTests
         Dim d As Integer = NewNews(b, Unique("N3"))
         b.Get("/Aktuality-seznam.html")
         Assert.Contains("SortTable();", b.Html)
-        b.Post("", Values("__EVENTTARGET", "ajaxSort", b.Name("hSort"), "sort" & a & ",sort" & d & ",sort" & c))
+        b.Reorder("sort" & a, "sort" & d, "sort" & c)
         b.Get("/Aktuality-seznam.html")
         Assert.Equal({a, d, c}, RowIds(b.Html, "tr").Where(Function(i) i = a OrElse i = c OrElse i = d).ToArray())
     End Sub

@@ -115,7 +115,7 @@ Public Class ReferenceTests
         Dim c As Integer = NewCategory(b, Unique("B"))
         Dim d As Integer = NewCategory(b, Unique("C"))
         Assert.Contains("SortTable();", b.Html)
-        b.Post("", Values("__EVENTTARGET", "ajaxSort", b.Name("hSort"), "sort" & d & ",sort" & a & ",sort" & c))
+        b.Reorder("sort" & d, "sort" & a, "sort" & c)
         b.Get("/Reference-kategorie-seznam.html")
         Assert.Equal({d, a, c}, RowIds(b.Html, "tr").Where(Function(i) i = a OrElse i = c OrElse i = d).ToArray())
     End Sub
@@ -265,7 +265,7 @@ Public Class ReferenceTests
         Next
         Assert.Contains("SortUL();", b.Html)
 
-        b.Post("", Values("__EVENTTARGET", "ajaxSort", b.Name("hSort"), "sort" & ids(2) & ",sort" & ids(0) & ",sort" & ids(1)))
+        b.Reorder("sort" & ids(2), "sort" & ids(0), "sort" & ids(1))
         b.Get(address)
         Assert.Equal({ids(2), ids(0), ids(1)}, RowIds(b.Html, "li").ToArray())
 
@@ -344,7 +344,7 @@ Public Class ReferenceTests
         Dim c As Integer = NewReference(b, kat, Unique("B"))
         Dim d As Integer = NewReference(b, kat, Unique("C"))
         Assert.Contains("SortTable();", b.Html)
-        b.Post("", Values("__EVENTTARGET", "ajaxSort", b.Name("hSort"), "sort" & d & ",sort" & a & ",sort" & c))
+        b.Reorder("sort" & d, "sort" & a, "sort" & c)
         Assert.Single(Regex.Matches(b.Html, "<option value=""" & kat & """"))
         b.Get("/id-" & kat & "/Reference-seznam.html")
         Assert.Equal({d, a, c}, RowIds(b.Html, "tr").ToArray())

@@ -230,8 +230,7 @@ Public Class ServicesAndAboutTests
             Dim ids As String() = {NewArticle(b, section, a), NewArticle(b, section, c), NewArticle(b, section, d)}
             Assert.Contains("SortTable();", b.Html)
             ' The dragged order: D, A, C.
-            b.Post("", New Dictionary(Of String, String) From {
-                {"__EVENTTARGET", "ajaxSort"}, {"hSort", "sort" & ids(2) & ",sort" & ids(0) & ",sort" & ids(1)}})
+            b.Reorder("sort" & ids(2), "sort" & ids(0), "sort" & ids(1))
             Assert.Contains("HidePopInfo();", b.Html)
             b.Get("/" & section & "-seznam.html")
             Dim order = {Row(b.Html, d).Index, Row(b.Html, a).Index, Row(b.Html, c).Index}

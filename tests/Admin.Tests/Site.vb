@@ -141,6 +141,12 @@ Public Class Browser
         Return Send(request)
     End Function
 
+    ' What dragging rows or items does: SortTable/SortUL post the element ids ("sort{id}") in
+    ' their new order to the panel ajaxSort through the hidden field hSort.
+    Public Function Reorder(ParamArray elementIds As String()) As String
+        Return Post("", Forms.Values("__EVENTTARGET", "ajaxSort", Name("hSort"), String.Join(",", elementIds)))
+    End Function
+
     ' The name attribute of the first field whose id or name ends with the given control id.
     Public Function Name(controlId As String) As String
         Dim m As Match = Regex.Match(Html, "<(input|textarea|select)\b[^>]*\bname=""([^""]*\$)?" & Regex.Escape(controlId) & """", RegexOptions.IgnoreCase)
