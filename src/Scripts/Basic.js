@@ -33,7 +33,8 @@ function ConfirmDelete(sTitle, sText, sUrl, sConfirm, sCancel) {
 }
 
 // Rows and items whose id is "sort" + record id are dragged into a new order, which goes to
-// the hidden field hSort and back to the server through the panel ajaxSort.
+// the hidden field hSort and back to the server through the panel ajaxSort, in the background
+// as the panel's AJAX request does, so that the page keeps the dragged order.
 function SortItems(sContainer, sItems) {
     $(function () {
         $(sContainer).sortable({
@@ -42,7 +43,11 @@ function SortItems(sContainer, sItems) {
                 var ids = $(sContainer).find(sItems).map(function () { return this.id; }).get();
                 $('#hSort').val(ids.join(','));
                 ShowPopInfo('Probíhá ukládání pořadí...');
-                __doPostBack('ajaxSort', '');
+                var form = document.forms[0];
+                form.__EVENTTARGET.value = 'ajaxSort';
+                var data = $(form).serialize();
+                form.__EVENTTARGET.value = '';
+                $.post(form.action, data).always(HidePopInfo);
             }
         });
     });
