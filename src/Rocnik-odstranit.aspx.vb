@@ -9,6 +9,9 @@ Public Class Rocnik_odstranit
         If _UserID = "" Then Exit Sub
 
         DB.ExecuteCommand("DELETE FROM [projekty].[kategorie] WHERE id = '" & Replace(sID, "'", "''") & "'", "")
+        DB.ExecuteCommand("DELETE FROM [projekty].[fotografie] WHERE projektid IN (SELECT id FROM [projekty].[list] WHERE rokid = @rokid)", "", {New SqlParameter("@rokid", sID)})
+        DB.ExecuteCommand("DELETE FROM [nastaveni].[adresy] WHERE strankaid = 200 AND zaznamid IN (SELECT id FROM [projekty].[list] WHERE rokid = @rokid)", "", {New SqlParameter("@rokid", sID)})
+        DB.ExecuteCommand("DELETE FROM [projekty].[list] WHERE rokid = @rokid", "", {New SqlParameter("@rokid", sID)})
 
         Dim objDirectory As New ZenvoTix.DirectoryDelete
         Try

@@ -120,18 +120,31 @@ Public Class ReferenceTests
         Assert.Equal({d, a, c}, RowIds(b.Html, "tr").Where(Function(i) i = a OrElse i = c OrElse i = d).ToArray())
     End Sub
 
+    ' The category's references go with it, with their gallery rows and addresses; another
+    ' category's reference stays.
     <Fact>
-    Public Sub CategoryIsDeleted()
+    Public Sub CategoryIsDeletedWithItsReferences()
         Dim b As New Browser
         b.Login()
         Dim heading As String = Unique("Smazat")
         Dim id As Integer = NewCategory(b, heading)
+        Dim reference As Integer = NewReference(b, id, Unique("Smazat"))
+        b.Get("/zaznamid-" & id & "-" & reference & "/Reference-upravit.html")
+        b.Post("", Nothing, Upload("ctl00$cmdFoto", "a.png"))
+        Dim other As Integer = NewReference(b, NewCategory(b, Unique("Kat")), Unique("Zustane"))
+        Assert.Equal(1L, _Site.Sql("SELECT count(*) FROM ""projekty.fotografie"" WHERE projektid = $p0", reference))
+        Assert.Equal(1L, _Site.Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE strankaid = 200 AND zaznamid = $p0", reference))
+        b.Get("/Reference-kategorie-seznam.html")
         Dim address As String = "/id-" & id & "/Reference-kategorie-odstranit.html"
         Assert.Contains("ConfirmDelete('Odstranit kategorii', 'Opravdu chcete odstranit kategorii? Budou odstraněné všechny reference v této kategorii.','" & address & "','','')", b.Html)
         b.Get(address)
         Assert.Equal("/Reference-kategorie-seznam.html", b.Url.AbsolutePath)
         Assert.Contains("ShowNotify('Kategorie je odstraněná.', 5, 0);", b.Html)
         Assert.Equal(0, RowId(b.Html, heading))
+        Assert.Equal(0L, _Site.Sql("SELECT count(*) FROM ""projekty.list"" WHERE id = $p0", reference))
+        Assert.Equal(0L, _Site.Sql("SELECT count(*) FROM ""projekty.fotografie"" WHERE projektid = $p0", reference))
+        Assert.Equal(0L, _Site.Sql("SELECT count(*) FROM ""nastaveni.adresy"" WHERE strankaid = 200 AND zaznamid = $p0", reference))
+        Assert.Equal(1L, _Site.Sql("SELECT count(*) FROM ""projekty.list"" WHERE id = $p0", other))
     End Sub
 
     ' ---------------------------------------------------------------- references list
