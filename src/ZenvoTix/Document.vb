@@ -74,18 +74,18 @@ Public Class Document
     End Function
     
     Public Function JednoznakovePredlozky(ByVal str As String) As String
-        'Rozlouceni jednoznakovych predlozek s dalsiho slovem
+        'Rozlouceni jednoznakovych predlozek s dalsiho slovem (jen samostatne pismeno, ne konec slova)
         str = str.Replace("  ", " ")
-        str = str.Replace("s ", "s&nbsp;")
-        str = str.Replace("S ", "S&nbsp;")
-        str = str.Replace("a ", "a&nbsp;")
-        str = str.Replace("A ", "A&nbsp;")
-        str = str.Replace("o ", "o&nbsp;")
-        str = str.Replace("O ", "O&nbsp;")
-        str = str.Replace("v ", "v&nbsp;")
-        str = str.Replace("V ", "V&nbsp;")
-        str = str.Replace("i ", "i&nbsp;")
-        str = str.Replace("I ", "I&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)s ", "s&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)S ", "S&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)a ", "a&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)A ", "A&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)o ", "o&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)O ", "O&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)v ", "v&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)V ", "V&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)i ", "i&nbsp;")
+        str = RegularExpressions.Regex.Replace(str, "(?<!\w)I ", "I&nbsp;")
         str = str.Replace("'", "''")
         Return str
     End Function
@@ -180,6 +180,8 @@ Public Class Document
 				
             If s = ">" Then
                 iStarty = (iStrart + 1)
+            Else
+                iStarty = iStrart
             End If
 				
             str = str.Remove(iStop, iStarty - iStop)
@@ -208,12 +210,14 @@ Public Class Document
 				
             If s = ">" Then
                 iStarty = (iStrart + 1)
+            Else
+                iStarty = iStrart
             End If
 				
             str = str.Remove(iStop, iStarty - iStop)
         End While
 			
-        str = str.Replace("</font>", "")
+        str = RegularExpressions.Regex.Replace(str, "</font>", "", RegularExpressions.RegexOptions.IgnoreCase)
 			
         'lowcase
         While True
@@ -238,6 +242,8 @@ Public Class Document
 				
             If s = "}" Then
                 iStarty = (iStrart + 1)
+            Else
+                iStarty = iStrart
             End If
 			
             str = str.Remove(iStop, iStarty - iStop)

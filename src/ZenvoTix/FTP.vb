@@ -29,7 +29,7 @@ Friend Class FTP
         request.Method = WebRequestMethods.Ftp.MakeDirectory
         request.Credentials = credential
         Try
-            request.GetResponse()
+            request.GetResponse().Close()
         Catch
         End Try
     End Sub
@@ -41,12 +41,14 @@ Friend Class FTP
  
         Try
             Dim response As FtpWebResponse = request.GetResponse
+            response.Close()
             Return True
         Catch ex As WebException
             Dim response As FtpWebResponse = ex.Response
-            If FtpStatusCode.ActionNotTakenFileUnavailable = response.StatusCode Then
+            If response IsNot Nothing AndAlso FtpStatusCode.ActionNotTakenFileUnavailable = response.StatusCode Then
                 Return False
             End If
+            Throw
         End Try
         
         Return True

@@ -52,9 +52,10 @@ Public Class File
         Dim fs As System.IO.FileStream
         Dim bw As System.IO.BinaryWriter
         Dim client As WebClient = New WebClient
+        Dim data As Byte() = client.DownloadData(url)
         fs = New System.IO.FileStream(SaveFile, System.IO.FileMode.Create)
         bw = New System.IO.BinaryWriter(fs)
-        bw.Write(client.DownloadData(url))
+        bw.Write(data)
         bw.Close()
         fs.Close()
     End Sub
@@ -68,7 +69,7 @@ Public Class File
             pageHtml = utf8.GetString(client.DownloadData(url))
             Return pageHtml
         Catch ex As Exception
-            Return ex.ToString
+            Return ""
         End Try
     End Function
     

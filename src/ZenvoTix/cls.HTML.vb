@@ -62,7 +62,7 @@ Public Class HTML
                 z = z + 1
             Loop
 
-            If pr = ">" Then vr = z + 1
+            If pr = ">" Then vr = z + 1 Else vr = z
             str = str.Remove(k, vr - k)
         Loop
 
@@ -82,11 +82,11 @@ Public Class HTML
                 z = z + 1
             Loop
 
-            If pr = ">" Then vr = z + 1
+            If pr = ">" Then vr = z + 1 Else vr = z
             str = str.Remove(k, vr - k)
         Loop
 
-        str = str.Replace("</font>", "")
+        str = RegularExpressions.Regex.Replace(str, "</font>", "", RegularExpressions.RegexOptions.IgnoreCase)
 
         'CSS Font face
         Do
@@ -103,7 +103,7 @@ Public Class HTML
                 z = z + 1
             Loop
 
-            If pr = "}" Then vr = z + 1
+            If pr = "}" Then vr = z + 1 Else vr = z
             str = str.Remove(k, vr - k)
         Loop
 
@@ -125,9 +125,10 @@ Public Class HTML
         Dim pg As String = ""
         Dim wr As New WebClient
 
+        Dim data As Byte() = wr.DownloadData(url)
         Dim tempStream As New FileStream(SaveFile, FileMode.Create)
         Dim binaryWriter As New BinaryWriter(tempStream)
-        binaryWriter.Write(wr.DownloadData(url))
+        binaryWriter.Write(data)
         binaryWriter.Close()
         tempStream.Close()
 
@@ -143,7 +144,7 @@ Public Class HTML
             pg = utf.GetString(wr.DownloadData(url))
             Return pg
         Catch ex As Exception
-            Return ex.ToString
+            Return ""
         End Try
     End Function
 End Class

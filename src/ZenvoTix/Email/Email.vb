@@ -82,6 +82,7 @@ Module Email
             oSend.Send(msg)
         Catch ex As Exception
         End Try
+        msg.Dispose()
     End Sub
     
     
@@ -110,6 +111,7 @@ Module Email
             oSend.Send(msg)
         Catch ex As Exception
         End Try
+        msg.Dispose()
     End Sub
     
 End Module

@@ -189,12 +189,12 @@ Public Class Images
         OriginalFile = OriginalFile.ToLower
 
 
-        Dim startPoint As Point = New Point(iTop, iLeft)
-        Dim endPoint As Point = New Point(iBottom, iRight)
+        Dim startPoint As Point = New Point(iLeft, iTop)
+        Dim endPoint As Point = New Point(iRight, iBottom)
 
         Dim originalImage As Bitmap = New Bitmap(Path & "\" & OriginalFile)
 
-        Dim croppedImage As New Bitmap(endPoint.Y - startPoint.Y, endPoint.X - startPoint.X)
+        Dim croppedImage As New Bitmap(endPoint.X - startPoint.X, endPoint.Y - startPoint.Y)
         Dim gr As Graphics = Graphics.FromImage(croppedImage)
 
         gr.DrawImage(originalImage, New Rectangle(0, 0, croppedImage.Width, croppedImage.Height), startPoint.X, startPoint.Y, croppedImage.Width, croppedImage.Height, GraphicsUnit.Pixel)
