@@ -105,7 +105,11 @@ Public Class Sluzby_Upravit
     Private Sub cmdFoto1_FileUploaded(sender As Object, e As Telerik.Web.UI.FileUploadedEventArgs) Handles cmdFoto1.FileUploaded
         UlozitZaznam()
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To cmdFoto1.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim doc As New ZenvoTix.Document
             Dim sFotoNazev As String, sPripona As String
             sFotoNazev = doc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto1.UploadedFiles(i).FileName), "-")

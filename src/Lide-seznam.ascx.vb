@@ -63,7 +63,7 @@ Public Class Lide_seznam
                     sNazory &= " " & Html(dataRow("titul2" & _Language))
                 End If
                 sNazory &= "</td>"
-                sNazory &= "<td class=""pointer""><a href=""mailto://" & Html(dataRow("email")) & """>" & Html(dataRow("email")) & "</a></td>"
+                sNazory &= "<td class=""pointer""><a href=""mailto:" & Html(dataRow("email")) & """>" & Html(dataRow("email")) & "</a></td>"
                 sNazory &= "<td class=""pointer"">" & Html(dataRow("telefon")) & "</td>"
                 sNazory &= "<td class=""pointer"">" & Html(dataRow("mobil")) & "</td>"
 

@@ -33,12 +33,12 @@ Public Class Lide_upravit
         If Not Integer.TryParse(sID, iID) Then sID = ""
 
         lblBC.Text = "<a href=""/Lide-seznam.html"">Lidé</a>"
+        If sID = "0" Then sID = ""
         If sID = "" Then
             lblFoto1.Visible = False
             cmdFoto1Delete.Visible = False
             chkZobrazit.Checked = True
         End If
-        If sID = "0" Then sID = ""
         If sID <> "" Then
             sID = Request.QueryString("id")
             lblCaption.Text = "Lidé - kontakt"
@@ -124,7 +124,11 @@ Public Class Lide_upravit
         UlozitZaznam()
 
         Dim i As Int16
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i = 0 To cmdFoto1.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
 
             Dim oDocument As ZenvoTix.Document = New ZenvoTix.Document
             Dim sName As String = oDocument.OdstranitDiakritiku(System.IO.Path.GetFileNameWithoutExtension(cmdFoto1.UploadedFiles(i).FileName), "-")

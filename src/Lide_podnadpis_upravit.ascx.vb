@@ -100,7 +100,7 @@ Public Class Lide_podnadpis_upravit
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         UlozitZaznam()
-        Response.Redirect(sAdresaStorno)
+        Response.Redirect(sAdresaSave)
     End Sub
 
     Private Sub cmdStorno_Click(sender As Object, e As EventArgs) Handles cmdStorno.Click

@@ -56,6 +56,8 @@ Partial Public Class Onas_Upravit
 
         Me.lblBC.Text = "<a href=""/Onas-seznam.html"">O nás</a>"
 
+        If Me.sID = "0" Then Me.sID = ""
+
         ' Načtení obrázků
         If Me.sID = "" Then
             Me.lblFoto1.Visible = False
@@ -65,8 +67,6 @@ Partial Public Class Onas_Upravit
             Me.lblFoto3.Visible = False
             Me.cmdFoto3Delete.Visible = False
         End If
-
-        If Me.sID = "0" Then Me.sID = ""
 
         If Me.sID <> "" Then
             Me.sID = Request.QueryString("id")
@@ -179,7 +179,11 @@ Partial Public Class Onas_Upravit
         Dim dr As DataRow
         Dim cImage As ZenvoTix.Images.Images
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To Me.cmdFoto1.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim cDoc As New ZenvoTix.Document
             sFileName = cDoc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(Me.cmdFoto1.UploadedFiles(i).FileName), "-")
             sFilePripona = IO.Path.GetExtension(Me.cmdFoto1.UploadedFiles(i).FileName)
@@ -239,7 +243,11 @@ Partial Public Class Onas_Upravit
         Dim dr As DataRow
         Dim cImage As ZenvoTix.Images.Images
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To Me.cmdFoto2.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim cDoc As New ZenvoTix.Document
             sFileName = cDoc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(Me.cmdFoto2.UploadedFiles(i).FileName), "-")
             sFilePripona = IO.Path.GetExtension(Me.cmdFoto2.UploadedFiles(i).FileName)
@@ -302,7 +310,11 @@ Partial Public Class Onas_Upravit
         Dim dr As DataRow
         Dim cImage As ZenvoTix.Images.Images
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To Me.cmdFoto3.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim cDoc As New ZenvoTix.Document
             sFileName = cDoc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(Me.cmdFoto3.UploadedFiles(i).FileName), "-")
             sFilePripona = IO.Path.GetExtension(Me.cmdFoto3.UploadedFiles(i).FileName)

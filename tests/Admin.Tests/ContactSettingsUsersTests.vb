@@ -95,7 +95,7 @@ Public Class ContactSettingsUsersTests
         Dim r = Row(b.Html, name)
         Assert.Equal(id, r.Id)
         Assert.Contains("Ing. " & name & " Ph.D.</td>", r.Html)
-        Assert.Contains(">petr@firma.example</a></td><td class=""pointer"">491 100 200</td><td class=""pointer"">603 300 400</td><td class=""pointer"">Kontakt</td>", r.Html)
+        Assert.Contains("<a href=""mailto:petr@firma.example"">petr@firma.example</a></td><td class=""pointer"">491 100 200</td><td class=""pointer"">603 300 400</td><td class=""pointer"">Kontakt</td>", r.Html)
     End Sub
 
     <Fact>
