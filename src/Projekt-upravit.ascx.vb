@@ -118,7 +118,7 @@ Public Class Projekt_upravit
 
         Dim sFotoItems As String = ""
         ' Hlavní datová tabulka v databázi
-        Dim table As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " WHERE id = " & sID, "")
+        Dim table As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " WHERE id = '" & sID & "'", "")
         Dim react As DataRow
 
         ' Nastavení aktivity podle druhu akce
@@ -180,7 +180,7 @@ Public Class Projekt_upravit
         ' ===========================================================
         ' Hlavní datová tabulka v databázi
 
-        table = DB.ExecuteSelectCommand("SELECT * FROM " & sTableFoto & " WHERE projektid = " & sID & " ORDER BY sort", "")
+        table = DB.ExecuteSelectCommand("SELECT * FROM " & sTableFoto & " WHERE projektid = '" & sID & "' ORDER BY sort", "")
 
         ' The list wrapper is written only when there is at least one photo. The empty case shows
         ' the phNoItem message instead.
@@ -238,7 +238,11 @@ Public Class Projekt_upravit
         ' With no uploaded files the count is -1 and the loop does not run.
         Dim iCount As Int16 = cmdFoto1.UploadedFiles.Count - 1
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For j As Int16 = 0 To iCount
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim cImageName As New ZenvoTix.Document
             Dim sFotonazev As String = cImageName.OdstranitDiakritiku(Path.GetFileNameWithoutExtension(cmdFoto1.UploadedFiles(j).FileName), "-")
 

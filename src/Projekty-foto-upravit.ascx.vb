@@ -32,13 +32,13 @@ Public Class Projekty_foto_upravit
         cmdFoto.OnClientFilesUploaded = "fUploaded"
         cmdFoto.AllowedFileExtensions = New String() {".jpg", ".png"}
 
-        lblBC.Text = "<a href=""/id-" & sKategorieID & "/Reference-seznam.html"">Reference</a>"
+        lblBC.Text = "<a href=""/id-" & Server.HtmlEncode(sKategorieID) & "/Reference-seznam.html"">Reference</a>"
         Dim dt = DB.ExecuteSelectCommand("SELECT nadpiscz, nadpis" & _Language & " FROM [projekty].[list] WHERE id = '" & Replace(sProjektID, "'", "''") & "'", "")
         If dt.Rows.Count > 0 Then
             Dim sTextBC = CStr(dt.Rows(0)("nadpis" & _Language))
             If sTextBC = "" Then sTextBC = CStr(dt.Rows(0)("nadpiscz"))
 
-            lblBC.Text &= "➞ <a href=""/zaznamid-" & sKategorieID & "-" & sProjektID & "/Reference-upravit.html"">" & sTextBC & "</a>"
+            lblBC.Text &= "➞ <a href=""/zaznamid-" & Server.HtmlEncode(sKategorieID) & "-" & Server.HtmlEncode(sProjektID) & "/Reference-upravit.html"">" & Server.HtmlEncode(sTextBC) & "</a>"
             cTitle._Nadpis(sTextBC)
         End If
 
@@ -97,7 +97,11 @@ Public Class Projekty_foto_upravit
 
         If Not JeVeSlozce(_PathFoto & "\Projekty", sFotoCestaAbsolutni) Then Exit Sub
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To cmdFoto.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim doc = New ZenvoTix.Document
             Dim sFileName = doc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
             Dim sFileExtension = CStr(IO.Path.GetExtension(cmdFoto.UploadedFiles(i).FileName))

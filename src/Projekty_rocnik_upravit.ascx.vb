@@ -109,7 +109,11 @@ Public Class Projekty_rocnik_upravit
         sFotoCestaRelativni = _PathFotoRelative & "/Projekty/" & sID & "/Rocnik"
         sFotoCestaAbsolutni = _PathFoto & "\Projekty\" & sID & "\Rocnik"
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To cmdFoto.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim doc As New Admin.ZenvoTix.Document
             Dim sFotoNazev As String = doc.OdstranitDiakritiku(System.IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
             Dim sFotoPripona As String = System.IO.Path.GetExtension(cmdFoto.UploadedFiles(i).FileName)

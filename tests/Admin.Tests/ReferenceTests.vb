@@ -256,6 +256,11 @@ Public Class ReferenceTests
         Assert.DoesNotContain("/Nahled/v1/", b.Html)
         Assert.Contains("name=""ctl00$cmdFoto1""", b.Html)
         Assert.False(Directory.Exists(Folder(kat, id, "Nahled")))
+
+        ' Two files chosen at once: the second replaces the first, each in its own version folder.
+        b.Post("", Nothing, Upload("ctl00$cmdFoto1", "prvni.png", "druha.png"))
+        Assert.Contains("/Foto/Projekty/" & kat & "/" & id & "/Nahled/v3/Nahled2/druha.png""", b.Html)
+        Assert.True(File.Exists(Folder(kat, id, "Nahled", "v2", "Nahled1", "prvni.png")))
     End Sub
 
     ' A photo uploaded after a reorder goes after the others: its sort is the reference's highest
@@ -293,7 +298,8 @@ Public Class ReferenceTests
         Dim b As New Browser
         b.Login()
         Dim kat As Integer = NewCategory(b, Unique("Kat"))
-        Dim id As Integer = NewReference(b, kat, Unique("Galerie"))
+        Dim heading As String = Unique("Dům & zahrada")
+        Dim id As Integer = NewReference(b, kat, heading)
         b.Get("/zaznamid-" & kat & "-" & id & "/Reference-upravit.html")
         b.Post("", Nothing, Upload("ctl00$cmdFoto", "prvni.png"))
         Dim photo As Integer = RowIds(b.Html, "li").Single()
@@ -302,6 +308,8 @@ Public Class ReferenceTests
 
         b.Get(edit)
         Assert.Contains("/v1/Nahled3/prvni.png""", b.Html)
+        ' The breadcrumb shows the reference's heading as text.
+        Assert.Contains(">" & heading.Replace("&", "&amp;") & "</a>➞ Upravit fotografii", b.Html)
         b.Post("ctl00$cmdSave", Values("ctl00$txtPopis", "Pohled z ulice", "ctl00$ddFoto_umisteni", "5"))
         Assert.Equal("/zaznamid-" & kat & "-" & id & "/Reference-upravit.html", b.Url.AbsolutePath)
         Assert.Contains("<div class=""popis"">Pohled z ulice</div>", b.Html)
