@@ -38,7 +38,7 @@ Public Class Aktuality_foto_upravit
             Dim sTextBC = CStr(dt.Rows(0)("nadpis" & _Language))
             If sTextBC = "" Then sTextBC = CStr(dt.Rows(0)("nadpiscz"))
 
-            lblBC.Text &= "➞ <a href=""/id-" & sAktualitaID & sAdresaStorno & """>" & sTextBC & "</a>"
+            lblBC.Text &= "➞ <a href=""/id-" & sAktualitaID & sAdresaStorno & """>" & Server.HtmlEncode(sTextBC) & "</a>"
             cTitle._Nadpis(sTextBC)
         End If
 
@@ -88,7 +88,11 @@ Public Class Aktuality_foto_upravit
     Private Sub cmdFoto_FileUploaded(ByVal sender As Object, ByVal e As Telerik.Web.UI.FileUploadedEventArgs) Handles cmdFoto.FileUploaded
         UlozitZaznam()
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To cmdFoto.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim doc = New ZenvoTix.Document
             Dim sFileName = doc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
             Dim sFileExtension = CStr(IO.Path.GetExtension(cmdFoto.UploadedFiles(i).FileName))

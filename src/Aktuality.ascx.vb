@@ -51,6 +51,8 @@ Public Class Aktuality_Upravit
 
         o.RadAsyncUpload(cmdSoubor)
         cmdSoubor.OnClientFilesUploaded = "fUploaded"
+        ' Only documents and pictures: the file is saved under its own extension in the web's folder.
+        cmdSoubor.AllowedFileExtensions = {".pdf", ".doc", ".docx", ".xls", ".xlsx", ".ppt", ".pptx", ".odt", ".ods", ".rtf", ".txt", ".zip", ".jpg", ".png"}
         cmdSoubor.Width = 50
 
         sID = Request.QueryString("id")
@@ -188,7 +190,7 @@ Public Class Aktuality_Upravit
             '----------------------------------------------------
             'Načtu odkaz
             '----------------------------------------------------
-            Links.LoadLink(CInt(sStrankaID), CShort(sID), txtTitle.Text, txtLink.Text, "", "", "")
+            Links.LoadLink(CInt(sStrankaID), CInt(sID), txtTitle.Text, txtLink.Text, "", "", "")
 
         End With
 
@@ -202,7 +204,7 @@ Public Class Aktuality_Upravit
         'Načtu fotogalerii
         '----------------------------------------------------
         Dim text As String = ""
-        Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & sTableFoto & " WHERE zaznamid = " & sID & " ORDER BY sort", "")
+        Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & sTableFoto & " WHERE zaznamid = '" & sID & "' ORDER BY sort", "")
         If dt.Rows.Count > 0 Then text &= "<ul id=""sort"">"
         For Each dr As DataRow In dt.Rows
             text &= "<li id=""sort" & dr.Item("id") & """>"
@@ -252,8 +254,8 @@ Public Class Aktuality_Upravit
             Dim obj As New ZenvoTix.Document
             Dim sNazev As String = obj.OdstranitDiakritiku(Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
             Dim sPripona As String = Path.GetExtension(cmdFoto.UploadedFiles(i).FileName)
-            Dim iID As Int16 = 0
-            Dim iSort As Int16 = 0
+            Dim iID As Integer = 0
+            Dim iSort As Integer = 0
 
             '----------------------------------------------------
             'Načtu foto a poznám sort, musí být zde - před kontrolou ID
@@ -267,7 +269,7 @@ Public Class Aktuality_Upravit
             End Try
             DB.ExecuteCommand("INSERT INTO " & sTableFoto & " (zaznamid, sort) VALUES (" & sID & ", " & iSort & ")", "")
             dtSort = DB.ExecuteSelectCommand("SELECT max(id) FROM " & sTableFoto, "")
-            iID = CShort(dtSort.Rows(0).Item(0))
+            iID = CInt(dtSort.Rows(0).Item(0))
 
             '----------------------------------------------------
             'Vytvořím cestu pro fotky
@@ -321,7 +323,11 @@ Public Class Aktuality_Upravit
         '----------------------------------------------------
         Call UlozitZaznam()
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To cmdFoto1.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
 
             '----------------------------------------------------
             'Připravím upload
@@ -408,7 +414,11 @@ Public Class Aktuality_Upravit
         '----------------------------------------------------
         Call UlozitZaznam()
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For i As Int16 = 0 To cmdSoubor.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
 
             '----------------------------------------------------
             'Připravím upload
@@ -526,7 +536,7 @@ Public Class Aktuality_Upravit
         '----------------------------------------------------
         If txtTitle.Text = "" Then txtTitle.Text = txtNadpis.Text
         If txtLink.Text = "" Then txtLink.Text = txtNadpis.Text
-        Dim sPrevod As String = Links.SaveLink(CInt(sStrankaID), CShort(sID), txtTitle.Text, txtLink.Text, "", "", "")
+        Dim sPrevod As String = Links.SaveLink(CInt(sStrankaID), CInt(sID), txtTitle.Text, txtLink.Text, "", "", "")
 
     End Sub
 

@@ -117,7 +117,7 @@ Module Links
 
 #Region "Load and Save Link"
 
-    Public Function SaveLink(ByVal iStrankaID As Integer, ByVal iZaznamID As Short, ByVal sTitle As String, ByVal sLink As String, Optional ByVal sTopMenuText As String = "", Optional ByVal sDescription As String = "", Optional ByVal sH1 As String = "") As String
+    Public Function SaveLink(ByVal iStrankaID As Integer, ByVal iZaznamID As Integer, ByVal sTitle As String, ByVal sLink As String, Optional ByVal sTopMenuText As String = "", Optional ByVal sDescription As String = "", Optional ByVal sH1 As String = "") As String
         Dim sFinalLink As String
         Dim sDoc As New ZenvoTix.Document
 
@@ -157,7 +157,7 @@ Module Links
         SaveLink = sLink
     End Function
 
-    Public Function SaveLinkRocnik(ByVal iStrankaID As Integer, ByVal iZaznamID As Short, ByVal iRocnikID As Short, ByVal sTitle As String, ByVal sLink As String, Optional ByVal sTopMenuText As String = "", Optional ByVal sDescription As String = "", Optional ByVal sH1 As String = "") As String
+    Public Function SaveLinkRocnik(ByVal iStrankaID As Integer, ByVal iZaznamID As Integer, ByVal iRocnikID As Integer, ByVal sTitle As String, ByVal sLink As String, Optional ByVal sTopMenuText As String = "", Optional ByVal sDescription As String = "", Optional ByVal sH1 As String = "") As String
         Dim sFinalLink As String
 
 
@@ -199,7 +199,7 @@ Module Links
         SaveLinkRocnik = sLink
     End Function
 
-    Public Sub LoadLinkRocnik(ByVal iStrankaID As Integer, ByVal iZaznamID As Short, ByVal iRocnikID As Integer, ByRef sTitle As String, ByRef sLink As String, Optional ByRef sTopMenuText As String = "", Optional ByRef sDescription As String = "", Optional ByRef sH1 As String = "")
+    Public Sub LoadLinkRocnik(ByVal iStrankaID As Integer, ByVal iZaznamID As Integer, ByVal iRocnikID As Integer, ByRef sTitle As String, ByRef sLink As String, Optional ByRef sTopMenuText As String = "", Optional ByRef sDescription As String = "", Optional ByRef sH1 As String = "")
         Dim sDtM As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND rocnikid = '" & iRocnikID & "' AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
         If sDtM.Rows.Count = 0 Then Exit Sub
 
@@ -210,7 +210,7 @@ Module Links
         sH1 = sDtM.Rows(0).Item("h1")
     End Sub
 
-    Public Sub LoadLink(ByVal iStrankaID As Integer, ByVal iZaznamID As Short, ByRef sTitle As String, ByRef sLink As String, Optional ByRef sTopMenuText As String = "", Optional ByRef sDescription As String = "", Optional ByRef sH1 As String = "")
+    Public Sub LoadLink(ByVal iStrankaID As Integer, ByVal iZaznamID As Integer, ByRef sTitle As String, ByRef sLink As String, Optional ByRef sTopMenuText As String = "", Optional ByRef sDescription As String = "", Optional ByRef sH1 As String = "")
         Dim sDtM As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND rocnikid = 0 AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
         If sDtM.Rows.Count = 0 Then Exit Sub
 

@@ -107,7 +107,11 @@ Partial Public Class UvodniStrana_Slider_Upravit
 
         UlozitZaznam()
 
+        ' Each file starts from the same folder, so its version folder is not appended to the last one's.
+        Dim sZakladAbsolutni As String = sFotoCestaAbsolutni, sZakladRelativni As String = sFotoCestaRelativni
         For n As Int16 = 0 To cmdFoto.UploadedFiles.Count - 1
+            sFotoCestaAbsolutni = sZakladAbsolutni
+            sFotoCestaRelativni = sZakladRelativni
             Dim title As ZenvoTix.Document = New ZenvoTix.Document
             Dim sNazevSouboru As String = title.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(n).FileName), "-")
             Dim sPripona As String = IO.Path.GetExtension(cmdFoto.UploadedFiles(n).FileName)

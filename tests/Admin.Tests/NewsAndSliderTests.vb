@@ -309,6 +309,11 @@ Public Class NewsAndSliderTests
         Assert.False(Directory.Exists(Path.Combine(NewsFolder(id), "Soubor")))
         Assert.DoesNotContain("Cenik-2026.pdf", b.Html)
         Assert.Contains("name=""ctl00$cmdSoubor""", b.Html)
+
+        ' A file of another kind, such as a page the web server would run, is not taken.
+        b.Post("", Nothing, {("ctl00$cmdSoubor", "stranka.aspx", Text.Encoding.ASCII.GetBytes("<p>Ceník</p>"))})
+        Assert.False(Directory.Exists(Path.Combine(NewsFolder(id), "Soubor")))
+        Assert.Contains("name=""ctl00$cmdSoubor""", b.Html)
     End Sub
 
     <Fact>
@@ -368,7 +373,8 @@ Public Class NewsAndSliderTests
         Dim photo As Integer = RowIds(b.Html, "li").Single()
         Dim page As String = "/zaznamid-" & id & "-" & photo & "/Aktuality-foto-upravit.html"
         b.Get(page)
-        Assert.Contains("<a href=""/id-" & id & "/Aktuality-upravit.html"">" & heading & "</a>", b.Html)
+        ' The breadcrumb shows the heading HTML-encoded, Ú as &#218;.
+        Assert.Contains("<a href=""/id-" & id & "/Aktuality-upravit.html"">" & heading.Replace("Ú", "&#218;") & "</a>", b.Html)
         Assert.Contains("/Foto/Aktuality/" & id & "/" & photo & "/v1/Nahled3/e1.png", b.Html)
         b.Post("ctl00$cmdSave", Values("ctl00$txtPopis", "Popisek fotky", "ctl00$ddFoto_umisteni", "7"))
         Assert.Equal("/id-" & id & "/Aktuality-upravit.html", b.Url.AbsolutePath)
