@@ -15,8 +15,8 @@ Public Class ChangeLanguage
 
         End Select
 
-        ' Throws without a Referer header, since UrlReferrer is then Nothing.
-        Response.Redirect(Request.UrlReferrer.ToString)
+        ' Without a Referer header (UrlReferrer is Nothing) it goes to the home page editor.
+        Response.Redirect(If(Request.UrlReferrer Is Nothing, "/Default.aspx", Request.UrlReferrer.ToString))
 
     End Sub
 

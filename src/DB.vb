@@ -15,8 +15,11 @@ Friend Module DB
         Dim myCommand As New SqlCommand(Command, myConnection)
         If Parameters IsNot Nothing Then myCommand.Parameters.AddRange(Parameters)
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
 
 
@@ -32,10 +35,9 @@ Friend Module DB
         Dim dt As New DataTable
         Try
             myAdapter.Fill(dt)
-        Catch ex As Exception
-
+        Finally
+            myConnection.Close()
         End Try
-        myConnection.Close()
         Return dt
     End Function
 

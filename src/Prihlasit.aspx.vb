@@ -26,8 +26,9 @@ Public Class Prihlasit
         If txtUserName.Text.Contains("'") Then Response.Redirect("/Prihlasit.html")
         If txtPassword.Text.Contains("'") Then Response.Redirect("/Prihlasit.html")
 
-        'Defaultní uživatel - uživatel ZenvoTix
-        If txtUserName.Text = "zenvotix" And txtPassword.Text = "<DEFAULT_USER_PASSWORD>" Then
+        'Defaultní uživatel - uživatel ZenvoTix, jen když je jeho heslo nastavené ve Web.config
+        Dim sDefaultHeslo As String = System.Configuration.ConfigurationManager.AppSettings("DefaultUserPassword")
+        If txtUserName.Text = "zenvotix" And sDefaultHeslo <> "" And txtPassword.Text = sDefaultHeslo Then
             _UserID = "999"
             _UserName = "PC Solution"
             _UserRealName = "PC Solution"
@@ -36,14 +37,15 @@ Public Class Prihlasit
 
         'Kontrola existujícího uživatele
         sSQL = "SELECT * FROM [users].[list] "
-        sSQL &= "WHERE username = '" & txtUserName.Text & "' "
-        sSQL &= "AND password = '" & txtPassword.Text & "'"
-        Dim dt As DataTable = DB.ExecuteSelectCommand(sSQL, "")
-        If dt.Rows.Count = 0 Then
+        sSQL &= "WHERE username = @username"
+        Dim dt As DataTable = DB.ExecuteSelectCommand(sSQL, "", {New SqlParameter("@username", txtUserName.Text)})
+        If dt.Rows.Count = 0 OrElse Not Docs._OveritHeslo(txtPassword.Text, CStr(dt.Rows(0).Item("password"))) Then
             _NotifyText = "Uživatelské jméno nebo heslo není správně zadané."
             Response.Redirect("/Prihlasit.html")
         End If
         Dim dr As DataRow = dt.Rows(0)
+        'Heslo uložené ještě bez hashe se nahradí hashem
+        If CStr(dr.Item("password")) = txtPassword.Text Then DB.ExecuteCommand("UPDATE [users].[list] SET password = @password WHERE id = @id", "", {New SqlParameter("@password", Docs._HashHesla(txtPassword.Text)), New SqlParameter("@id", dr.Item("id"))})
         _UserID = dr.Item("id")
         _UserName = dr.Item("username")
         _UserRealName = dr.Item("name")

@@ -69,6 +69,15 @@ Public Module Properties
 
 #Region "Cookies MasterAdmin"
 
+    ' Cookies, které nesou identitu uživatele, jsou chráněné klíčem serveru (machineKey), takže
+    ' upravenou hodnotu OveritCookie odmítne výjimkou a getter vrátí "".
+    Private Function PodepsatCookie(ByVal sHodnota As String, ByVal sNazev As String) As String
+        Return System.Web.HttpServerUtility.UrlTokenEncode(System.Web.Security.MachineKey.Protect(System.Text.Encoding.UTF8.GetBytes(sHodnota), sNazev))
+    End Function
+    Private Function OveritCookie(ByVal sHodnota As String, ByVal sNazev As String) As String
+        Return System.Text.Encoding.UTF8.GetString(System.Web.Security.MachineKey.Unprotect(System.Web.HttpServerUtility.UrlTokenDecode(sHodnota), sNazev))
+    End Function
+
     Public Property _UserID() As String
         Get
             Try
@@ -77,7 +86,7 @@ Public Module Properties
                     aCookie = New System.Web.HttpCookie("_UserID")
                     System.Web.HttpContext.Current.Response.Cookies.Add(aCookie)
                 End If
-                Return System.Web.HttpContext.Current.Request.Cookies("_UserID").Value
+                Return OveritCookie(System.Web.HttpContext.Current.Request.Cookies("_UserID").Value, "_UserID")
             Catch ex As Exception
                 Return ""
             End Try
@@ -89,7 +98,7 @@ Public Module Properties
                 System.Web.HttpContext.Current.Response.Cookies.Add(aCookie)
             End If
             System.Web.HttpContext.Current.Response.Cookies("_UserID").Expires = Now.AddDays(30)
-            System.Web.HttpContext.Current.Response.Cookies("_UserID").Value = Value
+            System.Web.HttpContext.Current.Response.Cookies("_UserID").Value = PodepsatCookie(Value, "_UserID")
         End Set
     End Property
     Public Property _UserName() As String
@@ -100,7 +109,7 @@ Public Module Properties
                     aCookie = New System.Web.HttpCookie("_UserName")
                     System.Web.HttpContext.Current.Response.Cookies.Add(aCookie)
                 End If
-                Return System.Web.HttpContext.Current.Request.Cookies("_UserName").Value
+                Return OveritCookie(System.Web.HttpContext.Current.Request.Cookies("_UserName").Value, "_UserName")
             Catch ex As Exception
                 Return ""
             End Try
@@ -112,7 +121,7 @@ Public Module Properties
                 System.Web.HttpContext.Current.Response.Cookies.Add(aCookie)
             End If
             System.Web.HttpContext.Current.Response.Cookies("_UserName").Expires = Now.AddDays(30)
-            System.Web.HttpContext.Current.Response.Cookies("_UserName").Value = Value
+            System.Web.HttpContext.Current.Response.Cookies("_UserName").Value = PodepsatCookie(Value, "_UserName")
         End Set
     End Property
     Public Property _UserRealName() As String

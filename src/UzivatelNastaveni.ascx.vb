@@ -31,7 +31,7 @@ Public Class GlobalPage_UzivatelNastaveni
         DB.ExecuteCommand("UPDATE " & sTable & " SET " & sSet & " WHERE id = @id", "", {
                           New SqlParameter("@name", txtName.Text),
                           New SqlParameter("@username", txtUserName.Text),
-                          New SqlParameter("@password", txtPassword.Text),
+                          New SqlParameter("@password", Docs._HashHesla(txtPassword.Text)),
                           New SqlParameter("@id", CInt(Val(sID)))})
         If sID = _UserID Then
             _UserName = txtUserName.Text

@@ -408,8 +408,9 @@ INSERT INTO [nastaveni].[zaznam] ([id]) VALUES (900)
 SET IDENTITY_INSERT [nastaveni].[zaznam] OFF
 GO
 
--- The name goes into the _UserRealName cookie, so it is kept ASCII.
+-- The name goes into the _UserRealName cookie, so it is kept ASCII. The password (README) is
+-- stored as Docs._HashHesla makes it.
 SET IDENTITY_INSERT [users].[list] ON
-INSERT INTO [users].[list] ([id], [name], [username], [password]) VALUES (1, N'Administrator', N'admin', N'Sprava-2026')
+INSERT INTO [users].[list] ([id], [name], [username], [password]) VALUES (1, N'Administrator', N'admin', N'PBKDF2$xv3uPknruBrp4L/Kh12lXDwiqvOEm1LNk4mEKddG6B/nVuSy6ODdoiUEVNrd1T4h')
 SET IDENTITY_INSERT [users].[list] OFF
 GO

@@ -280,6 +280,8 @@ Public Class ContactSettingsUsersTests
 
         Dim other As New Browser
         other.Login(user, "Heslo-1")
+        ' A password stored before hashing logs in once and is then stored hashed.
+        Assert.StartsWith("PBKDF2$", CStr(_Site.Sql("SELECT password FROM ""users.list"" WHERE id = $p0", id)))
         other.Get("/Seznam-Uzivatelu.html")
         Assert.Contains("<td class=""item-edit first"" colspan=""2""><a href=""/id-" & id & "/Nastaveni-Uzivatele.html"">Editovat</a></td>", other.Html)
         Assert.DoesNotContain("Odstranit-Uzivatele", other.Html)
@@ -299,6 +301,7 @@ Public Class ContactSettingsUsersTests
         Assert.Equal("/Seznam-Uzivatelu.html", b.Url.AbsolutePath)
         Assert.Contains("ShowNotify('Nastavení uživatele je uložené.', 5, 0);", b.Html)
         Assert.Contains("<td>" & user & "k</td><td>Karel Dvorak</td>", b.Html)
+        Assert.StartsWith("PBKDF2$", CStr(_Site.Sql("SELECT password FROM ""users.list"" WHERE id = $p0", id)))
 
         Dim other As New Browser
         other.Login(user & "k", "Heslo-1")

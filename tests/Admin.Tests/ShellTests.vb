@@ -44,6 +44,9 @@ Public Class ShellTests
         Assert.DoesNotContain("ShowNotify(", b.Html)
         b.Login("admin", "x'x")
         Assert.Equal("/Prihlasit.html", b.Url.AbsolutePath)
+        ' The built-in user logs in only with a password that Web.config sets, and it sets none.
+        b.Login("zenvotix", "<DEFAULT_USER_PASSWORD>")
+        Assert.Equal("/Prihlasit.html", b.Url.AbsolutePath)
 
         ' A robot that fills the field hidden from people is sent away.
         b.Get("/Prihlasit.html")
@@ -87,6 +90,12 @@ Public Class ShellTests
         Assert.Contains("Čeština", b.Html)
         Assert.Equal("Vítejte", b.Fields()("ctl00$txtNadpis"))
         Assert.Equal("Domu", b.Fields()("ctl00$txtLink"))
+
+        ' Typed in, with no page to go back to, the switch lands on the home page editor.
+        b.Url = Nothing
+        b.Get("/ChangeLanguage.aspx?lang=en")
+        Assert.Equal("/Uvodni-strana.html", b.Url.AbsolutePath)
+        Assert.Contains("Angličtina", b.Html)
     End Sub
 
     <Fact>
