@@ -13,9 +13,7 @@ Public Class _Default
         Call Admin.Init.Initialize()
         ' The notice is cleared once it is queued, so it shows on one response only.
         If _NotifyText <> "" Then
-            Dim gUnixTime As Short = 5
-            ' The value 5 is passed to ShowNotify as its second argument.
-            ajax.ResponseScripts.Add("ShowNotify('" & _NotifyText & "', " & CStr(CInt(gUnixTime)) & ", 0);")
+            ajax.ResponseScripts.Add("ShowNotify('" & _NotifyText & "', 5, 0);")
             _NotifyText = ""
         End If
         DetectPage()

@@ -9,7 +9,7 @@ Public Class Prihlasit
         txtUserName.Focus()
 
         If _NotifyText <> "" Then
-            ajax.ResponseScripts.Add("ShowNotify('" & _NotifyText & "', " & 5 & ", 0);")
+            ajax.ResponseScripts.Add("ShowNotify('" & _NotifyText & "', 5, 0);")
             _NotifyText = ""
         End If
     End Sub
