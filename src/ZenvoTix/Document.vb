@@ -123,98 +123,98 @@ Public Class Document
     
     Public Function OdstranitFontZHTML(ByVal str As String) As String
         Dim sTextLowcase As String
-        Dim iStrart As Integer
-        Dim iStop As Integer
-        Dim iStarty As Integer
+        Dim iPos As Integer
+        Dim iStart As Integer
+        Dim iEnd As Integer
 			
         'lowcase
         While True
             sTextLowcase = str.ToLower
-            iStrart = sTextLowcase.IndexOf("font-family:")
-            iStop = iStrart
-            If iStrart = -1 Then
+            iPos = sTextLowcase.IndexOf("font-family:")
+            iStart = iPos
+            If iPos = -1 Then
                 Exit While
             End If
 				
-            Dim s As String = ""
+            Dim sChar As String = ""
             While True
-                If iStrart = sTextLowcase.Length Then
+                If iPos = sTextLowcase.Length Then
                     Exit While
                 End If
-                s = sTextLowcase.Substring(iStrart, 1)
-                If s = """" Or s = ";" Then
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = """" Or sChar = ";" Then
                     Exit While
                 End If
-                iStrart += 1
+                iPos += 1
             End While
 				
-            If s = ";" Then
-                iStarty = (iStrart + 1)
+            If sChar = ";" Then
+                iEnd = (iPos + 1)
             Else
-                iStarty = iStrart
+                iEnd = iPos
             End If
 				
-            str = str.Remove(iStop, iStarty - iStop)
+            str = str.Remove(iStart, iEnd - iStart)
         End While
 			
         'lowcase
         While True
             sTextLowcase = str.ToLower
-            iStrart = sTextLowcase.IndexOf("<font face")
-            iStop = iStrart
-            If iStrart = -1 Then
+            iPos = sTextLowcase.IndexOf("<font face")
+            iStart = iPos
+            If iPos = -1 Then
                 Exit While
             End If
 				
-            Dim s As String = ""
+            Dim sChar As String = ""
             While True
-                If iStrart = sTextLowcase.Length Then
+                If iPos = sTextLowcase.Length Then
                     Exit While
                 End If
-                s = sTextLowcase.Substring(iStrart, 1)
-                If s = ">" Then
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = ">" Then
                     Exit While
                 End If
-                iStrart += 1
+                iPos += 1
             End While
 				
-            If s = ">" Then
-                iStarty = (iStrart + 1)
+            If sChar = ">" Then
+                iEnd = (iPos + 1)
             Else
-                iStarty = iStrart
+                iEnd = iPos
             End If
 				
-            str = str.Remove(iStop, iStarty - iStop)
+            str = str.Remove(iStart, iEnd - iStart)
         End While
 			
         'lowcase
         While True
             sTextLowcase = str.ToLower
-            iStrart = sTextLowcase.IndexOf("<font size")
-            iStop = iStrart
-            If iStrart = -1 Then
+            iPos = sTextLowcase.IndexOf("<font size")
+            iStart = iPos
+            If iPos = -1 Then
                 Exit While
             End If
 				
-            Dim s As String = ""
+            Dim sChar As String = ""
             While True
-                If iStrart = sTextLowcase.Length Then
+                If iPos = sTextLowcase.Length Then
                     Exit While
                 End If
-                s = sTextLowcase.Substring(iStrart, 1)
-                If s = ">" Then
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = ">" Then
                     Exit While
                 End If
-                iStrart += 1
+                iPos += 1
             End While
 				
-            If s = ">" Then
-                iStarty = (iStrart + 1)
+            If sChar = ">" Then
+                iEnd = (iPos + 1)
             Else
-                iStarty = iStrart
+                iEnd = iPos
             End If
 				
-            str = str.Remove(iStop, iStarty - iStop)
+            str = str.Remove(iStart, iEnd - iStart)
         End While
 			
         str = RegularExpressions.Regex.Replace(str, "</font>", "", RegularExpressions.RegexOptions.IgnoreCase)
@@ -222,31 +222,31 @@ Public Class Document
         'lowcase
         While True
             sTextLowcase = str.ToLower
-            iStrart = sTextLowcase.IndexOf("@font-face")
-            iStop = iStrart
-            If iStrart = -1 Then
+            iPos = sTextLowcase.IndexOf("@font-face")
+            iStart = iPos
+            If iPos = -1 Then
                 Exit While
             End If
 				
-            Dim s As String = ""
+            Dim sChar As String = ""
             While True
-                If iStrart = sTextLowcase.Length Then
+                If iPos = sTextLowcase.Length Then
                     Exit While
                 End If
-                s = sTextLowcase.Substring(iStrart, 1)
-                If s = "}" Then
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = "}" Then
                     Exit While
                 End If
-                iStrart += 1
+                iPos += 1
             End While
 				
-            If s = "}" Then
-                iStarty = (iStrart + 1)
+            If sChar = "}" Then
+                iEnd = (iPos + 1)
             Else
-                iStarty = iStrart
+                iEnd = iPos
             End If
 			
-            str = str.Remove(iStop, iStarty - iStop)
+            str = str.Remove(iStart, iEnd - iStart)
         End While
 			
         Return str

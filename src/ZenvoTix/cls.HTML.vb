@@ -19,92 +19,92 @@ Public Class HTML
     End Function
 
     Public Function OdstranitFontZHTML(ByVal str As String) As String
-        Dim l As String
-        Dim z, k As Integer
-        Dim vr As Integer
+        Dim sTextLowcase As String
+        Dim iPos, iStart As Integer
+        Dim iEnd As Integer
 
         'CSS Font
         Do
-            l = str.ToLower
-            z = l.IndexOf("font-family:")
-            k = z
-            If z = -1 Then Exit Do
+            sTextLowcase = str.ToLower
+            iPos = sTextLowcase.IndexOf("font-family:")
+            iStart = iPos
+            If iPos = -1 Then Exit Do
 
-            Dim pr As String = ""
+            Dim sChar As String = ""
             Do
-                If z = l.Length Then Exit Do
-                pr = l.Substring(z, 1)
-                If pr = """" Or pr = ";" Then Exit Do
-                z = z + 1
+                If iPos = sTextLowcase.Length Then Exit Do
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = """" Or sChar = ";" Then Exit Do
+                iPos = iPos + 1
             Loop
 
-            If pr = ";" Then
-                vr = z + 1
+            If sChar = ";" Then
+                iEnd = iPos + 1
             Else
-                vr = z
+                iEnd = iPos
             End If
 
-            str = str.Remove(k, vr - k)
+            str = str.Remove(iStart, iEnd - iStart)
         Loop
 
         'HTML FONT
         Do
-            l = str.ToLower
-            z = l.IndexOf("<font face")
-            k = z
-            If z = -1 Then Exit Do
+            sTextLowcase = str.ToLower
+            iPos = sTextLowcase.IndexOf("<font face")
+            iStart = iPos
+            If iPos = -1 Then Exit Do
 
-            Dim pr As String = ""
+            Dim sChar As String = ""
             Do
-                If z = l.Length Then Exit Do
-                pr = l.Substring(z, 1)
-                If pr = ">" Then Exit Do
-                z = z + 1
+                If iPos = sTextLowcase.Length Then Exit Do
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = ">" Then Exit Do
+                iPos = iPos + 1
             Loop
 
-            If pr = ">" Then vr = z + 1 Else vr = z
-            str = str.Remove(k, vr - k)
+            If sChar = ">" Then iEnd = iPos + 1 Else iEnd = iPos
+            str = str.Remove(iStart, iEnd - iStart)
         Loop
 
 
         'HTML FONT
         Do
-            l = str.ToLower
-            z = l.IndexOf("<font size")
-            k = z
-            If z = -1 Then Exit Do
+            sTextLowcase = str.ToLower
+            iPos = sTextLowcase.IndexOf("<font size")
+            iStart = iPos
+            If iPos = -1 Then Exit Do
 
-            Dim pr As String = ""
+            Dim sChar As String = ""
             Do
-                If z = l.Length Then Exit Do
-                pr = l.Substring(z, 1)
-                If pr = ">" Then Exit Do
-                z = z + 1
+                If iPos = sTextLowcase.Length Then Exit Do
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = ">" Then Exit Do
+                iPos = iPos + 1
             Loop
 
-            If pr = ">" Then vr = z + 1 Else vr = z
-            str = str.Remove(k, vr - k)
+            If sChar = ">" Then iEnd = iPos + 1 Else iEnd = iPos
+            str = str.Remove(iStart, iEnd - iStart)
         Loop
 
         str = RegularExpressions.Regex.Replace(str, "</font>", "", RegularExpressions.RegexOptions.IgnoreCase)
 
         'CSS Font face
         Do
-            l = str.ToLower
-            z = l.IndexOf("@font-face")
-            k = z
-            If z = -1 Then Exit Do
+            sTextLowcase = str.ToLower
+            iPos = sTextLowcase.IndexOf("@font-face")
+            iStart = iPos
+            If iPos = -1 Then Exit Do
 
-            Dim pr As String = ""
+            Dim sChar As String = ""
             Do
-                If z = l.Length Then Exit Do
-                pr = l.Substring(z, 1)
-                If pr = "}" Then Exit Do
-                z = z + 1
+                If iPos = sTextLowcase.Length Then Exit Do
+                sChar = sTextLowcase.Substring(iPos, 1)
+                If sChar = "}" Then Exit Do
+                iPos = iPos + 1
             Loop
 
-            If pr = "}" Then vr = z + 1 Else vr = z
-            str = str.Remove(k, vr - k)
+            If sChar = "}" Then iEnd = iPos + 1 Else iEnd = iPos
+            str = str.Remove(iStart, iEnd - iStart)
         Loop
 
         Return str
