@@ -48,7 +48,6 @@ Public Class File
     End Function
     
     Public Sub SaveExternalFileToString(ByVal url As String, ByVal SaveFile As String)
-        Dim pageHtml As String = ""
         Dim fs As System.IO.FileStream
         Dim bw As System.IO.BinaryWriter
         Dim client As WebClient = New WebClient

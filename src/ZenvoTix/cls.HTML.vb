@@ -111,21 +111,20 @@ Public Class HTML
     End Function
 
     Public Function SaveExternalHTMLPageToString(ByVal url As String) As String
-        Dim pg As String = ""
-        Dim wr As New WebClient
-        Dim utf As New UTF8Encoding()
+        Dim pageHtml As String = ""
+        Dim client As New WebClient
+        Dim utf8 As New UTF8Encoding()
         Try
-            pg = utf.GetString(wr.DownloadData(url))
-            Return pg
+            pageHtml = utf8.GetString(client.DownloadData(url))
+            Return pageHtml
         Catch
             Return ""
         End Try
     End Function
     Public Sub SaveExternalFileToString(ByVal url As String, ByVal SaveFile As String)
-        Dim pg As String = ""
-        Dim wr As New WebClient
+        Dim client As New WebClient
 
-        Dim data As Byte() = wr.DownloadData(url)
+        Dim data As Byte() = client.DownloadData(url)
         Dim tempStream As New FileStream(SaveFile, FileMode.Create)
         Dim binaryWriter As New BinaryWriter(tempStream)
         binaryWriter.Write(data)
@@ -135,14 +134,14 @@ Public Class HTML
     End Sub
 
     Public Function SaveExternalHTMLPageWithPasswordToString(ByVal url As String, ByVal username As String, ByVal password As String, ByVal domain As String) As String
-        Dim pg As String = ""
-        Dim wr As New WebClient
-        Dim utf As New UTF8Encoding()
+        Dim pageHtml As String = ""
+        Dim client As New WebClient
+        Dim utf8 As New UTF8Encoding()
 
-        wr.Credentials = New NetworkCredential(username, password, domain)
+        client.Credentials = New NetworkCredential(username, password, domain)
         Try
-            pg = utf.GetString(wr.DownloadData(url))
-            Return pg
+            pageHtml = utf8.GetString(client.DownloadData(url))
+            Return pageHtml
         Catch ex As Exception
             Return ""
         End Try
