@@ -31,10 +31,10 @@ Public Class Images
 
             If height < iHeight Then iHeight = height
 
-            Dim onePerden As Double = height / 100
-            Dim prevel_procent As Double = 100 - (iHeight / onePerden)
-            Dim onePerdeni As Double = width / 100
-            Dim dif1 As Double = prevel_procent * onePerdeni
+            Dim onePercentHeight As Double = height / 100
+            Dim prevel_procent As Double = 100 - (iHeight / onePercentHeight)
+            Dim onePercentWidth As Double = width / 100
+            Dim dif1 As Double = prevel_procent * onePercentWidth
             Dim vel1 As Integer = width - dif1
             Dim obrazek As Bitmap
             Dim newSize1 As New Size(vel1, iHeight)
@@ -87,10 +87,10 @@ Public Class Images
 
             If width < iWidth Then iWidth = width
 
-            Dim onePerden As Double = width / 100
-            Dim prevel_procent As Double = 100 - (iWidth / onePerden)
-            Dim onePerdeni As Double = height / 100
-            Dim dif1 As Double = prevel_procent * onePerdeni
+            Dim onePercentWidth As Double = width / 100
+            Dim prevel_procent As Double = 100 - (iWidth / onePercentWidth)
+            Dim onePercentHeight As Double = height / 100
+            Dim dif1 As Double = prevel_procent * onePercentHeight
             Dim vel1 As Integer = height - dif1
 
             obr.Dispose()
