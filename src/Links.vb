@@ -119,40 +119,40 @@ Module Links
 
     Public Function SaveLink(ByVal iStrankaID As Integer, ByVal iZaznamID As Integer, ByVal sTitle As String, ByVal sLink As String, Optional ByVal sTopMenuText As String = "", Optional ByVal sDescription As String = "", Optional ByVal sH1 As String = "") As String
         Dim sFinalLink As String
-        Dim sDoc As New ZenvoTix.Document
+        Dim doc As New ZenvoTix.Document
 
-        sLink = sDoc.OdstranitDiakritiku(sLink, "-")
+        sLink = doc.OdstranitDiakritiku(sLink, "-")
 
-        Dim sDtM As DataTable
-        Dim sPocitadlo As Int16 = 1
+        Dim dtAdresa As DataTable
+        Dim iPocitadlo As Int16 = 1
         Dim sNovyLink As String = sLink
 
-        sDtM = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND rocnikid = 0 AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
+        dtAdresa = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND rocnikid = 0 AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
         Do While True
-            Dim sDt As DataTable
-            If sDtM.Rows.Count > 0 Then
-                sDt = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "' AND shortid <> " & sDtM.Rows(0).Item("shortid"), "")
+            Dim dtShoda As DataTable
+            If dtAdresa.Rows.Count > 0 Then
+                dtShoda = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "' AND shortid <> " & dtAdresa.Rows(0).Item("shortid"), "")
             Else
-                sDt = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "'", "")
+                dtShoda = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "'", "")
             End If
 
-            If sDt.Rows.Count = 0 Then
+            If dtShoda.Rows.Count = 0 Then
                 sFinalLink = sNovyLink
                 Exit Do
             End If
 
-            sNovyLink = sLink & "-" & sPocitadlo
-            sPocitadlo += 1
+            sNovyLink = sLink & "-" & iPocitadlo
+            iPocitadlo += 1
         Loop
 
         sTitle = Docs._PrevestTextNaBezpecny(sTitle)
         sLink = Docs._PrevestTextNaBezpecny(sFinalLink)
         sTopMenuText = Docs._PrevestTextNaBezpecny(sTopMenuText)
 
-        If sDtM.Rows.Count = 0 Then
+        If dtAdresa.Rows.Count = 0 Then
             DB.ExecuteCommand("INSERT INTO [nastaveni].[adresy] (strankaid, zaznamid, titulek, adresa, hornimenu, h1, description, lang) VALUES (" & iStrankaID & ", " & iZaznamID & ", '" & sTitle & "', '" & sLink & "', '" & sTopMenuText & "', '" & Replace(sH1, "'", "''") & "', '" & Replace(sDescription, "'", "''") & "', '" & Replace(Properties._Language, "'", "''") & "')", "")
         Else
-            DB.ExecuteCommand("UPDATE [nastaveni].[adresy] SET titulek = '" & sTitle & "', hornimenu = '" & sTopMenuText & "', h1 = '" & Replace(sH1, "'", "''") & "', description = '" & Replace(sDescription, "'", "''") & "', adresa = '" & sLink & "' WHERE shortid = " & sDtM.Rows(0).Item("shortid"), "")
+            DB.ExecuteCommand("UPDATE [nastaveni].[adresy] SET titulek = '" & sTitle & "', hornimenu = '" & sTopMenuText & "', h1 = '" & Replace(sH1, "'", "''") & "', description = '" & Replace(sDescription, "'", "''") & "', adresa = '" & sLink & "' WHERE shortid = " & dtAdresa.Rows(0).Item("shortid"), "")
         End If
         SaveLink = sLink
     End Function
@@ -161,64 +161,64 @@ Module Links
         Dim sFinalLink As String
 
 
-        Dim sDoc As New ZenvoTix.Document
-        sLink = sDoc.OdstranitDiakritiku(sLink, "-")
+        Dim doc As New ZenvoTix.Document
+        sLink = doc.OdstranitDiakritiku(sLink, "-")
 
-        Dim sDtM As DataTable
-        Dim sPocitadlo As Int16 = 1
+        Dim dtAdresa As DataTable
+        Dim iPocitadlo As Int16 = 1
         Dim sNovyLink As String = sLink
 
-        sDtM = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND rocnikid = '" & iRocnikID & "' AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
+        dtAdresa = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND rocnikid = '" & iRocnikID & "' AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
         Do While True
-            Dim sDt As DataTable
-            If sDtM.Rows.Count > 0 Then
-                sDt = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "' AND shortid <> " & sDtM.Rows(0).Item("shortid"), "")
+            Dim dtShoda As DataTable
+            If dtAdresa.Rows.Count > 0 Then
+                dtShoda = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "' AND shortid <> " & dtAdresa.Rows(0).Item("shortid"), "")
             Else
-                sDt = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "'", "")
+                dtShoda = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE adresa = '" & Replace(sNovyLink, "'", "''") & "'", "")
             End If
 
-            If sDt.Rows.Count = 0 Then
+            If dtShoda.Rows.Count = 0 Then
                 sFinalLink = sNovyLink
                 Exit Do
             End If
 
-            sNovyLink = sLink & "-" & sPocitadlo
-            sPocitadlo += 1
+            sNovyLink = sLink & "-" & iPocitadlo
+            iPocitadlo += 1
         Loop
 
         sTitle = Docs._PrevestTextNaBezpecny(sTitle)
         sLink = Docs._PrevestTextNaBezpecny(sFinalLink)
         sTopMenuText = Docs._PrevestTextNaBezpecny(sTopMenuText)
 
-        If sDtM.Rows.Count = 0 Then
+        If dtAdresa.Rows.Count = 0 Then
             DB.ExecuteCommand("INSERT INTO [nastaveni].[adresy] (strankaid, zaznamid, rocnikid, titulek, adresa, hornimenu, h1, description, lang) VALUES (" & iStrankaID & ", 0, " & iRocnikID & ", '" & sTitle & "', '" & sLink & "', '" & sTopMenuText & "', '" & Replace(sH1, "'", "''") & "', '" & Replace(sDescription, "'", "''") & "', '" & Replace(Properties._Language, "'", "''") & "')", "")
         Else
-            DB.ExecuteCommand("UPDATE [nastaveni].[adresy] SET titulek = '" & sTitle & "', hornimenu = '" & sTopMenuText & "', h1 = '" & Replace(sH1, "'", "''") & "', description = '" & Replace(sDescription, "'", "''") & "', adresa = '" & sLink & "' WHERE shortid = " & sDtM.Rows(0).Item("shortid"), "")
+            DB.ExecuteCommand("UPDATE [nastaveni].[adresy] SET titulek = '" & sTitle & "', hornimenu = '" & sTopMenuText & "', h1 = '" & Replace(sH1, "'", "''") & "', description = '" & Replace(sDescription, "'", "''") & "', adresa = '" & sLink & "' WHERE shortid = " & dtAdresa.Rows(0).Item("shortid"), "")
         End If
 
         SaveLinkRocnik = sLink
     End Function
 
     Public Sub LoadLinkRocnik(ByVal iStrankaID As Integer, ByVal iZaznamID As Integer, ByVal iRocnikID As Integer, ByRef sTitle As String, ByRef sLink As String, Optional ByRef sTopMenuText As String = "", Optional ByRef sDescription As String = "", Optional ByRef sH1 As String = "")
-        Dim sDtM As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND rocnikid = '" & iRocnikID & "' AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
-        If sDtM.Rows.Count = 0 Then Exit Sub
+        Dim dtAdresa As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND rocnikid = '" & iRocnikID & "' AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
+        If dtAdresa.Rows.Count = 0 Then Exit Sub
 
-        sTitle = sDtM.Rows(0).Item("titulek")
-        sLink = sDtM.Rows(0).Item("adresa")
-        sTopMenuText = sDtM.Rows(0).Item("hornimenu")
-        sDescription = sDtM.Rows(0).Item("description")
-        sH1 = sDtM.Rows(0).Item("h1")
+        sTitle = dtAdresa.Rows(0).Item("titulek")
+        sLink = dtAdresa.Rows(0).Item("adresa")
+        sTopMenuText = dtAdresa.Rows(0).Item("hornimenu")
+        sDescription = dtAdresa.Rows(0).Item("description")
+        sH1 = dtAdresa.Rows(0).Item("h1")
     End Sub
 
     Public Sub LoadLink(ByVal iStrankaID As Integer, ByVal iZaznamID As Integer, ByRef sTitle As String, ByRef sLink As String, Optional ByRef sTopMenuText As String = "", Optional ByRef sDescription As String = "", Optional ByRef sH1 As String = "")
-        Dim sDtM As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND rocnikid = 0 AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
-        If sDtM.Rows.Count = 0 Then Exit Sub
+        Dim dtAdresa As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [nastaveni].[adresy] WHERE strankaid = '" & iStrankaID & "' AND zaznamid = '" & iZaznamID & "' AND rocnikid = 0 AND lang = '" & Replace(Properties._Language, "'", "''") & "'", "")
+        If dtAdresa.Rows.Count = 0 Then Exit Sub
 
-        sTitle = sDtM.Rows(0).Item("titulek")
-        sLink = sDtM.Rows(0).Item("adresa")
-        sTopMenuText = sDtM.Rows(0).Item("hornimenu")
-        sDescription = sDtM.Rows(0).Item("description")
-        sH1 = sDtM.Rows(0).Item("h1")
+        sTitle = dtAdresa.Rows(0).Item("titulek")
+        sLink = dtAdresa.Rows(0).Item("adresa")
+        sTopMenuText = dtAdresa.Rows(0).Item("hornimenu")
+        sDescription = dtAdresa.Rows(0).Item("description")
+        sH1 = dtAdresa.Rows(0).Item("h1")
     End Sub
 
 #End Region
