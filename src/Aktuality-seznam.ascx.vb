@@ -47,18 +47,7 @@ Public Class Aktuality_Seznam
         End If
 
         'Menu data
-        Dim nStrankaID As Integer = CInt(sStrankaID)
-        Dim nPoradi As Integer = 0
-        Dim sTitle As String = txtTitle.Text
-        Dim sLink As String = txtLink.Text
-        Dim sHorniMenuText As String = txtHorniMenuText.Text
-        Dim sDescription As String = txtDescription.Text
-        Dim sKeywords As String = ""
-        Call Links.LoadLink(nStrankaID, nPoradi, sTitle, sLink, sHorniMenuText, sDescription, sKeywords)
-        txtDescription.Text = sDescription
-        txtHorniMenuText.Text = sHorniMenuText
-        txtLink.Text = sLink
-        txtTitle.Text = sTitle
+        Call Links.LoadLink(CInt(sStrankaID), 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
 
     End Sub
 
@@ -123,14 +112,7 @@ Public Class Aktuality_Seznam
         Call DB.ExecuteCommand(sSQL, "")
 
         'Menu data
-        Dim nStrankaID As Integer = CInt(sStrankaID)
-        Dim nPoradi As Integer = 0
-        Dim sTitle As String = txtTitle.Text
-        Dim sLink As String = txtLink.Text
-        Dim sHorniMenuText As String = txtHorniMenuText.Text
-        Dim sDescription As String = txtDescription.Text
-        Dim sKeywords As String = ""
-        Dim sVysledek As String = Links.SaveLink(nStrankaID, nPoradi, sTitle, sLink, sHorniMenuText, sDescription, sKeywords)
+        Call Links.SaveLink(CInt(sStrankaID), 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
 
     End Sub
 

@@ -536,7 +536,7 @@ Public Class Aktuality_Upravit
         '----------------------------------------------------
         If txtTitle.Text = "" Then txtTitle.Text = txtNadpis.Text
         If txtLink.Text = "" Then txtLink.Text = txtNadpis.Text
-        Dim sPrevod As String = Links.SaveLink(CInt(sStrankaID), CInt(sID), txtTitle.Text, txtLink.Text, "", "", "")
+        Links.SaveLink(CInt(sStrankaID), CInt(sID), txtTitle.Text, txtLink.Text, "", "", "")
 
     End Sub
 

@@ -102,7 +102,7 @@ Public Class Kontakt_zaznam
         If (txtTitle.Text = "") Then txtTitle.Text = txtNadpis.Text
         If (txtLink.Text = "") Then txtLink.Text = txtNadpis.Text
 
-        Dim sLink As String = Links.SaveLink(CInt(sID), 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
+        Links.SaveLink(CInt(sID), 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
     End Sub
 
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSave.Click

@@ -36,8 +36,7 @@ Public Class UvodniStrana_Zaznam
         Else
             ajax.ResponseScripts.Add("$('.label-localize').css('display','none');")
         End If
-        Dim intID As Integer = sID
-        Links.LoadLink(intID, 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
+        Links.LoadLink(sID, 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
     End Sub
 
     Sub UlozitZaznam()
@@ -48,7 +47,7 @@ Public Class UvodniStrana_Zaznam
         If txtLink.Text = "" Then
             txtLink.Text = txtNadpis.Text
         End If
-        Dim sRet As String = Links.SaveLink(sID, 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
+        Links.SaveLink(sID, 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
     End Sub
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click

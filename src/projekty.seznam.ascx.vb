@@ -20,8 +20,6 @@ Partial Public Class Projekty_seznam
         cmdNovy.Attributes.Add("onclick", "ShowPopInfo('Probíhá načítání stránky...');")
         cmdSave.Attributes.Add("onclick", "ShowPopInfo('Probíhá ukládání stránky...');")
 
-        Dim loc As New ZenvoTix.Localize
-
         NacistData()
 
         NacistKategorie()
@@ -139,7 +137,7 @@ Partial Public Class Projekty_seznam
         DB.ExecuteCommand("UPDATE [projekty].[zaznam] SET nadpis" & _Language & " = '" & Docs._PrevestTextNaBezpecny(txtNadpis.Text) & "', text" & _Language & " = '" & Docs._PrevestTextNaBezpecny(txtText.Text) & "' WHERE id = " & sStrankaID, "")
 
         'TAB seo
-        Dim s As String = Links.SaveLink(sStrankaID, 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
+        Links.SaveLink(sStrankaID, 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
 
         _NotifyText = "Stránka je uložená."
 
