@@ -97,8 +97,8 @@ Public Class Aktuality_foto_upravit
             Dim sFileName = doc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
             Dim sFileExtension = CStr(IO.Path.GetExtension(cmdFoto.UploadedFiles(i).FileName))
 
-            Dim objDirectoryD = New ZenvoTix.DirectoryDelete
-            objDirectoryD.Delete(sFotoCestaAbsolutni)
+            Dim objDirectory = New ZenvoTix.DirectoryDelete
+            objDirectory.Delete(sFotoCestaAbsolutni)
 
             If bPovolitVerzeFotografii Then
                 Dim dt = DB.ExecuteSelectCommand("SELECT fotoverze FROM " & sTable & " WHERE id = @id", "", {New SqlParameter("@id", CInt(sID))})
@@ -128,8 +128,8 @@ Public Class Aktuality_foto_upravit
         UlozitZaznam()
 
         Try
-            Dim objDirectoryD = New ZenvoTix.DirectoryDelete
-            objDirectoryD.Delete(sFotoCestaAbsolutni)
+            Dim objDirectory = New ZenvoTix.DirectoryDelete
+            objDirectory.Delete(sFotoCestaAbsolutni)
         Catch ex As Exception
 
         End Try

@@ -45,8 +45,6 @@ Partial Public Class Onas_Upravit
         cmdFoto3.Width = Unit.Pixel(50)
         ' Fotografie
 
-        Dim lab As Label
-
 
         Me.sID = Request.QueryString("id")
 
@@ -77,8 +75,7 @@ Partial Public Class Onas_Upravit
             Me.lblCaption.Text = "O nás"
             cTitle._Podnadpis("nový článek")
             ' Titulek článku
-            lab = Me.lblBC
-            lab.Text &= "➞ Nový článek"
+            Me.lblBC.Text &= "➞ Nový článek"
 
             Me.chkZobrazit.Checked = True
         End If
@@ -104,7 +101,6 @@ Partial Public Class Onas_Upravit
         ' Načtení dat
         Dim dt As DataTable
         Dim dr As DataRow
-        Dim lab As Label
 
         If Me.sID = "" Then Me.ajax.ResponseScripts.Add("$('.label-localize').css('display','none');") : Exit Sub
 
@@ -122,11 +118,9 @@ Partial Public Class Onas_Upravit
 
         ' Titulek článku
         If Me.txtNadpis.Text <> "" Then
-            lab = Me.lblBC
-            lab.Text &= "➞ " & Me.txtNadpis.Text
+            Me.lblBC.Text &= "➞ " & Me.txtNadpis.Text
         Else
-            lab = Me.lblBC
-            lab.Text &= "➞ " & dr("nadpiscz")
+            Me.lblBC.Text &= "➞ " & dr("nadpiscz")
         End If
 
         ' Localization

@@ -13,13 +13,11 @@ Public Class Projekt_odstranit
         DB.ExecuteCommand("DELETE FROM [projekty].[fotografie] WHERE projektid = '" & Replace(sID, "'", "''") & "'", "")
         DB.ExecuteCommand("DELETE FROM [nastaveni].[adresy] WHERE strankaid = 200 AND zaznamid = '" & Replace(sID, "'", "''") & "'", "")
 
-        Dim objDirectory As New ZenvoTix.DirectoryDelete
-
         Try
             Dim sCesta = _PathFoto & "\Projekty\" & sKategorie & "\" & sID
             If JeVeSlozce(_PathFoto & "\Projekty", sCesta) Then
-                Dim objDirectoryM As New ZenvoTix.DirectoryDelete
-                objDirectoryM.Delete(sCesta)
+                Dim objDirectory As New ZenvoTix.DirectoryDelete
+                objDirectory.Delete(sCesta)
             End If
         Catch ex As Exception
 

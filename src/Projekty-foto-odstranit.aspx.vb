@@ -13,13 +13,11 @@ Public Class Projekty_foto_odstranit
 
         DB.ExecuteCommand("DELETE FROM [projekty].[fotografie] WHERE id = '" & Replace(sID, "'", "''") & "'", "")
 
-        Dim objDirectory As New ZenvoTix.DirectoryDelete
-
         Try
             Dim sCesta = _PathFoto & "\Projekty\" & sKategorieID & "\" & sProjektID & "\" & sID
             If JeVeSlozce(_PathFoto & "\Projekty", sCesta) Then
-                Dim objDirectoryM As New ZenvoTix.DirectoryDelete
-                objDirectoryM.Delete(sCesta)
+                Dim objDirectory As New ZenvoTix.DirectoryDelete
+                objDirectory.Delete(sCesta)
             End If
         Catch ex As Exception
 

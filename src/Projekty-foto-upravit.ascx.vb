@@ -106,8 +106,8 @@ Public Class Projekty_foto_upravit
             Dim sFileName = doc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
             Dim sFileExtension = CStr(IO.Path.GetExtension(cmdFoto.UploadedFiles(i).FileName))
 
-            Dim objDirectoryD = New ZenvoTix.DirectoryDelete
-            objDirectoryD.Delete(sFotoCestaAbsolutni)
+            Dim objDirectory = New ZenvoTix.DirectoryDelete
+            objDirectory.Delete(sFotoCestaAbsolutni)
 
             If bPovolitVerzeFotografii Then
                 Dim dt = DB.ExecuteSelectCommand("SELECT fotoverze FROM " & sTable & " WHERE id = '" & Replace(sID, "'", "''") & "'", "")
@@ -146,8 +146,8 @@ Public Class Projekty_foto_upravit
 
         Try
             If JeVeSlozce(_PathFoto & "\Projekty", sFotoCestaAbsolutni) Then
-                Dim objDirectoryD = New ZenvoTix.DirectoryDelete
-                objDirectoryD.Delete(sFotoCestaAbsolutni)
+                Dim objDirectory = New ZenvoTix.DirectoryDelete
+                objDirectory.Delete(sFotoCestaAbsolutni)
             End If
         Catch ex As Exception
 

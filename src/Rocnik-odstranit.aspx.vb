@@ -13,12 +13,11 @@ Public Class Rocnik_odstranit
         DB.ExecuteCommand("DELETE FROM [nastaveni].[adresy] WHERE strankaid = 200 AND zaznamid IN (SELECT id FROM [projekty].[list] WHERE rokid = @rokid)", "", {New SqlParameter("@rokid", sID)})
         DB.ExecuteCommand("DELETE FROM [projekty].[list] WHERE rokid = @rokid", "", {New SqlParameter("@rokid", sID)})
 
-        Dim objDirectory As New ZenvoTix.DirectoryDelete
         Try
             Dim sCesta = _PathFoto & "\Projekty\" & sID
             If JeVeSlozce(_PathFoto & "\Projekty", sCesta) Then
-                Dim objDirectoryM As New ZenvoTix.DirectoryDelete
-                objDirectoryM.Delete(sCesta)
+                Dim objDirectory As New ZenvoTix.DirectoryDelete
+                objDirectory.Delete(sCesta)
             End If
         Catch ex As Exception
 

@@ -84,8 +84,6 @@ Public Class TopMenu
         Dim strgOut As String = ""
         Dim sClick As String = ""
 
-        Dim iRecordId As String = Request.QueryString("id")
-
         ' A submenu appears only for UvodniStrana, Projekty and Kontakt, and only when
         ' gSubMenuSelected is above zero. In every other case the container stays hidden.
         If gTopMenuSelected = _TopMenu.UvodniStrana And gSubMenuSelected > 0 Then
