@@ -100,8 +100,8 @@ Public Class Projekt_upravit
         ' controls, which must be rebuilt each time.
         NacistData()
 
-        Dim lSort As ZenvoTix.SortItems = New ZenvoTix.SortItems
-        lSort.InsertSorting(sTableFoto, ZenvoTix.SortItems.eRazeni.Seznam)
+        Dim cSort As ZenvoTix.SortItems = New ZenvoTix.SortItems
+        cSort.InsertSorting(sTableFoto, ZenvoTix.SortItems.eRazeni.Seznam)
 
         txtNadpis.Focus()
 
@@ -109,8 +109,8 @@ Public Class Projekt_upravit
 
     Sub UmisteniFotografie()
         ' Naplní úložiště pro umístění fotografie
-        Dim cActions As New ZenvoTix.Foto_umisteni
-        cActions.NaplnitRozbalovaciSeznam(ddFoto_umisteni)
+        Dim cFotoUmisteni As New ZenvoTix.Foto_umisteni
+        cFotoUmisteni.NaplnitRozbalovaciSeznam(ddFoto_umisteni)
         ' -------------------------------------------------------------------------
     End Sub
 
@@ -119,17 +119,17 @@ Public Class Projekt_upravit
         Dim sFotoItems As String = ""
         ' Hlavní datová tabulka v databázi
         Dim table As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " WHERE id = '" & sID & "'", "")
-        Dim react As DataRow
+        Dim dr As DataRow
 
         ' Nastavení aktivity podle druhu akce
         ' ===========================================================
         If table.Rows.Count > 0 Then
-            react = table.Rows(0)
+            dr = table.Rows(0)
 
-            Dim sNadpis As String = react("nadpis" & Properties._Language)
+            Dim sNadpis As String = dr("nadpis" & Properties._Language)
             sNadpis = sNadpis.Replace("#", " ")
             ' Falls back to the Czech title when the current language has none.
-            If sNadpis = "" Then sNadpis = react("nadpiscz").ToString.Replace("#", " ")
+            If sNadpis = "" Then sNadpis = dr("nadpiscz").ToString.Replace("#", " ")
 
             lblBC.Text &= "➞ " & sNadpis
 
@@ -140,20 +140,20 @@ Public Class Projekt_upravit
             End If
             cTitle._Nadpis(sNadpis)
 
-            txtNadpis.Text = react("nadpis" & Properties._Language)
-            txtKratkytext.Text = react("kratkytext" & Properties._Language)
-            txtText.Text = react("text" & Properties._Language)
-            chkZobrazit.Checked = react("zobrazit" & Properties._Language)
+            txtNadpis.Text = dr("nadpis" & Properties._Language)
+            txtKratkytext.Text = dr("kratkytext" & Properties._Language)
+            txtText.Text = dr("text" & Properties._Language)
+            chkZobrazit.Checked = dr("zobrazit" & Properties._Language)
 
-            ddFoto_umisteni.SelectedValue = react("foto_umisteni")
+            ddFoto_umisteni.SelectedValue = dr("foto_umisteni")
 
             ' Lokalizační hodnoty
             If Properties._Language <> "cz" Then
                 ' When editing a language other than Czech, the Czech originals are shown beside
                 ' the fields as a reference.
-                lblNazev.Text = react("nadpiscz")
-                lblText.Text = react("textcz")
-                lblKratkytext.Text = react("kratkytextcz")
+                lblNazev.Text = dr("nadpiscz")
+                lblText.Text = dr("textcz")
+                lblKratkytext.Text = dr("kratkytextcz")
             Else
                 ' Zruší kopírování
                 ' ============================================
@@ -162,8 +162,8 @@ Public Class Projekt_upravit
 
             ' The path is root\category\record\Nahled\v{fotoverze}\Nahled1\name+extension. The
             ' check uses Nahled1, but the preview shows the Nahled2 copy of the same upload.
-            If IO.File.Exists(sFotoCestaAbsolutni & "\" & sKategorieID & "\" & sID & "\Nahled\v" & react("fotoverze") & "\Nahled1\" & react("fotonazev") & react("fotopripona")) = True Then
-                lblFoto1.Text = "<img src=""" & sFotoCestaRelativni & "/" & sKategorieID & "/" & sID & "/Nahled/v" & react("fotoverze") & "/Nahled2/" & react("fotonazev") & react("fotopripona") & """ alt=""" & react("fotonazev") & """ />"
+            If IO.File.Exists(sFotoCestaAbsolutni & "\" & sKategorieID & "\" & sID & "\Nahled\v" & dr("fotoverze") & "\Nahled1\" & dr("fotonazev") & dr("fotopripona")) = True Then
+                lblFoto1.Text = "<img src=""" & sFotoCestaRelativni & "/" & sKategorieID & "/" & sID & "/Nahled/v" & dr("fotoverze") & "/Nahled2/" & dr("fotonazev") & dr("fotopripona") & """ alt=""" & dr("fotonazev") & """ />"
                 cmdFoto1.Visible = False
                 lblFoto1.Visible = True
                 cmdFoto1Delete.Visible = True
@@ -188,20 +188,20 @@ Public Class Projekt_upravit
             sFotoItems &= "<ul id=""sort"">"
         End If
 
-        For Each react In table.Rows
+        For Each dr In table.Rows
 
             ' The item id is "sort" followed by the photo row ID, for example sort57.
-            sFotoItems &= "<li id=""sort" & react("id") & """>"
+            sFotoItems &= "<li id=""sort" & dr("id") & """>"
             sFotoItems &= "<div class=""image"">"
             ' Gallery thumbnails live under category\record\photoID\v{fotoverze}\Nahled3, matching
             ' the folders written in cmdFoto_FileUploaded.
-            sFotoItems &= "<img src=""" & sFotoCestaRelativni & "/" & sKategorieID & "/" & sID & "/" & react("id") & "/v" & react("fotoverze") & "/Nahled3/" & react("fotonazev") & react("fotopripona") & """ alt=""" & react("fotonazev") & """ class=""thumb"" />"
+            sFotoItems &= "<img src=""" & sFotoCestaRelativni & "/" & sKategorieID & "/" & sID & "/" & dr("id") & "/v" & dr("fotoverze") & "/Nahled3/" & dr("fotonazev") & dr("fotopripona") & """ alt=""" & dr("fotonazev") & """ class=""thumb"" />"
             sFotoItems &= "</div>"
             sFotoItems &= "<div class=""popis"">"
-            sFotoItems &= react("popis" & Properties._Language)
+            sFotoItems &= dr("popis" & Properties._Language)
             sFotoItems &= "</div>"
-            sFotoItems &= "<div class=""cmdEditovat width-50""><a href=""/strankaid-" & sKategorieID & "-" & sID & "-" & react("id") & sAdresaUpravit & """>Upravit</a></div>"
-            sFotoItems &= "<div class=""cmdOdstranit width-50"" onclick=""ConfirmDelete('Odstranit fotografii', 'Opravdu chcete odstranit fotografii " & react("fotonazev") & react("fotopripona") & "?','/strankaid-" & sKategorieID & "-" & sID & "-" & react("id") & sAdresaOdstranit & "','','');return false;"">"
+            sFotoItems &= "<div class=""cmdEditovat width-50""><a href=""/strankaid-" & sKategorieID & "-" & sID & "-" & dr("id") & sAdresaUpravit & """>Upravit</a></div>"
+            sFotoItems &= "<div class=""cmdOdstranit width-50"" onclick=""ConfirmDelete('Odstranit fotografii', 'Opravdu chcete odstranit fotografii " & dr("fotonazev") & dr("fotopripona") & "?','/strankaid-" & sKategorieID & "-" & sID & "-" & dr("id") & sAdresaOdstranit & "','','');return false;"">"
             sFotoItems &= "Odstranit"
             sFotoItems &= "</div>"
 
@@ -243,8 +243,8 @@ Public Class Projekt_upravit
         For j As Int16 = 0 To iCount
             sFotoCestaAbsolutni = sZakladAbsolutni
             sFotoCestaRelativni = sZakladRelativni
-            Dim cImageName As New ZenvoTix.Document
-            Dim sFotonazev As String = cImageName.OdstranitDiakritiku(Path.GetFileNameWithoutExtension(cmdFoto1.UploadedFiles(j).FileName), "-")
+            Dim cDocument As New ZenvoTix.Document
+            Dim sFotonazev As String = cDocument.OdstranitDiakritiku(Path.GetFileNameWithoutExtension(cmdFoto1.UploadedFiles(j).FileName), "-")
 
             Dim sFotoPripona As String = Path.GetExtension(cmdFoto1.UploadedFiles(j).FileName)
 
@@ -318,8 +318,8 @@ Public Class Projekt_upravit
         Dim iCount As Int16 = cmdFoto.UploadedFiles.Count - 1
 
         For i As Int16 = 0 To iCount
-            Dim cImageName As New ZenvoTix.Document
-            Dim sFotonazev As String = cImageName.OdstranitDiakritiku(Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
+            Dim cDocument As New ZenvoTix.Document
+            Dim sFotonazev As String = cDocument.OdstranitDiakritiku(Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
 
             Dim sFotoPripona As String = Path.GetExtension(cmdFoto.UploadedFiles(i).FileName)
 

@@ -32,16 +32,16 @@ Partial Public Class Projekty_seznam
     ''' Načtení Titulku, Textu, Perex
     ''' </summary>
     Public Sub NacistData()
-        Dim t As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [projekty].[zaznam] WHERE id = " & sStrankaID, "")
+        Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [projekty].[zaznam] WHERE id = " & sStrankaID, "")
 
-        Dim r As DataRow = t.Rows(0)
+        Dim dr As DataRow = dt.Rows(0)
 
-        txtNadpis.Text = CStr(r("nadpis" & _Language))
-        txtText.Text = CStr(r("text" & _Language))
+        txtNadpis.Text = CStr(dr("nadpis" & _Language))
+        txtText.Text = CStr(dr("text" & _Language))
 
         If _Language <> "cz" Then
-            lblNadpis.Text = CStr(r("nadpiscz"))
-            lblText.Text = CStr(r("textcz"))
+            lblNadpis.Text = CStr(dr("nadpiscz"))
+            lblText.Text = CStr(dr("textcz"))
         Else : ajax.ResponseScripts.Add("$('.label-localize').css('display','none');")
         End If
     End Sub
@@ -51,13 +51,13 @@ Partial Public Class Projekty_seznam
             Me.sKategorieID = Request.QueryString("id")
         End If
 
-        Dim t As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [projekty].[kategorie] ORDER BY rok DESC", "")
+        Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [projekty].[kategorie] ORDER BY rok DESC", "")
 
-        For Each r As DataRow In t.Rows
-            ddKategorie.Items.Add(New Telerik.Web.UI.RadComboBoxItem(CStr(r("nadpis" & _Language)), CStr(r("id"))))
+        For Each dr As DataRow In dt.Rows
+            ddKategorie.Items.Add(New Telerik.Web.UI.RadComboBoxItem(CStr(dr("nadpis" & _Language)), CStr(dr("id"))))
 
             If sKategorieID = "" Then
-                sKategorieID = CStr(r("id"))
+                sKategorieID = CStr(dr("id"))
             End If
         Next
 
@@ -65,7 +65,7 @@ Partial Public Class Projekty_seznam
             ddKategorie.SelectedValue = sKategorieID
         End If
 
-        If t.Rows.Count = 0 Then
+        If dt.Rows.Count = 0 Then
             ddKategorie.Visible = False
             phTable.Visible = False
             cmdNovy.Visible = False
@@ -84,49 +84,49 @@ Partial Public Class Projekty_seznam
     End Sub
 
     Public Sub NacistProjekty()
-        Dim sTable As String = ""
+        Dim sHTML As String = ""
 
-        Dim t As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & Me.sTable & " WHERE rokid = " & sKategorieID & " ORDER BY sort", "")
+        Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & Me.sTable & " WHERE rokid = " & sKategorieID & " ORDER BY sort", "")
 
-        For Each r As DataRow In t.Rows
+        For Each dr As DataRow In dt.Rows
 
-            sTable = sTable & "<tr id=""sort" & r("id") & """>"
+            sHTML = sHTML & "<tr id=""sort" & dr("id") & """>"
 
             'EDIT
-            sTable = sTable & "<td class=""item-edit first""><a href=""/" & "zaznamid-" & sKategorieID & "-" & r("id") & sAdresaUpravit & """>Upravit</a></td>"
+            sHTML = sHTML & "<td class=""item-edit first""><a href=""/" & "zaznamid-" & sKategorieID & "-" & dr("id") & sAdresaUpravit & """>Upravit</a></td>"
 
             'REMOVE
-            sTable = sTable & "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit referenci', 'Opravdu chcete odstranit referenci?','/" & "zaznamid-" & sKategorieID & "-" & r("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
+            sHTML = sHTML & "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit referenci', 'Opravdu chcete odstranit referenci?','/" & "zaznamid-" & sKategorieID & "-" & dr("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
 
             'PUBLIC            
-            sTable = sTable & "<td class=""pointer"">"
+            sHTML = sHTML & "<td class=""pointer"">"
 
-            If r("zobrazit" & _Language) = "False" Then
-                sTable = sTable & "<span class=""label label-red""> </span>" & "&nbsp;"
+            If dr("zobrazit" & _Language) = "False" Then
+                sHTML = sHTML & "<span class=""label label-red""> </span>" & "&nbsp;"
             End If
 
             'Lokalizace nadpisu
-            If r("nadpis" & _Language) = "" Then
-                r("nadpis" & _Language) = "<span class=""lokalizace-empty"">" & r("nadpiscz") & "</span>"
+            If dr("nadpis" & _Language) = "" Then
+                dr("nadpis" & _Language) = "<span class=""lokalizace-empty"">" & dr("nadpiscz") & "</span>"
             End If
 
             'Lokalizace textu
-            If r("kratkytext" & _Language) = "" Then
-                r("kratkytext" & _Language) = "<span class=""lokalizace-empty"">" & r("kratkytextcz") & "</span>"
+            If dr("kratkytext" & _Language) = "" Then
+                dr("kratkytext" & _Language) = "<span class=""lokalizace-empty"">" & dr("kratkytextcz") & "</span>"
             End If
 
-            sTable = sTable & r("nadpis" & _Language) & "</td>"
-            sTable = sTable & "<td class=""pointer"">" & r("kratkytext" & _Language) & "</td>"
+            sHTML = sHTML & dr("nadpis" & _Language) & "</td>"
+            sHTML = sHTML & "<td class=""pointer"">" & dr("kratkytext" & _Language) & "</td>"
 
-            sTable = sTable & "</tr>"
+            sHTML = sHTML & "</tr>"
         Next
 
-        ph.Controls.Add(New LiteralControl(sTable))
+        ph.Controls.Add(New LiteralControl(sHTML))
 
-        sTable = ""
+        sHTML = ""
 
         'Pokud neexistuje zadný záznam
-        If t.Rows.Count = 0 Then
+        If dt.Rows.Count = 0 Then
             phTable.Visible = False
             phNoItem.Controls.Add(New LiteralControl("<div class=""noitem"">" & "Není nalezená žádná reference." & "</div>"))
         End If
