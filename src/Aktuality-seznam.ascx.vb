@@ -56,10 +56,10 @@ Public Class Aktuality_Seznam
         Dim sZaznam As String = ""
 
         'Načtení kategorií
-        Dim RT As DataTable
-        RT = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " ORDER BY sort", "")
+        Dim dt As DataTable
+        dt = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " ORDER BY sort", "")
 
-        For Each dr As DataRow In RT.Rows
+        For Each dr As DataRow In dt.Rows
 
             sZaznam &= "<tr id=""sort" & dr("id") & """>"
 
@@ -87,7 +87,7 @@ Public Class Aktuality_Seznam
         sZaznam = ""
 
         'PopUlate without items
-        If RT.Rows.Count = 0 Then
+        If dt.Rows.Count = 0 Then
             phTable.Visible = False
             phNoItem.Controls.Add(New LiteralControl("<div class=""noitem"">Není nalezená žádná aktualita.</div>"))
         End If

@@ -28,24 +28,24 @@ Public Class Lide_seznam
     End Sub
 
     Public Sub NacistZaznamy()
-        Dim sNazory As String = ""
+        Dim sHtml As String = ""
         ' sTable is placed straight into the SQL text, so it must hold a table name. Rows come
         ' back in saved sort order.
         Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " ORDER BY sort", "")
 
         For Each dataRow As DataRow In dt.Rows
             ' Each row id is "sort" plus the record id, for example "sort12".
-            sNazory &= "<tr id=""sort" & dataRow("id") & """>"
+            sHtml &= "<tr id=""sort" & dataRow("id") & """>"
             ' The typ value picks the layout: 0 is a contact, 1 a heading and 2 a subheading. Any
             ' other value leaves an empty row.
             If dataRow("typ") = 0 Then
-                sNazory &= "<td class=""item-edit first""><a href=""/id-" & dataRow("id") & sAdresaUpravit & """>Upravit</a></td>"
-                sNazory &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit kontakt', 'Opravdu chcete odstranit kontakt?','/id-" & dataRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
-                sNazory &= "<td class=""pointer"">"
+                sHtml &= "<td class=""item-edit first""><a href=""/id-" & dataRow("id") & sAdresaUpravit & """>Upravit</a></td>"
+                sHtml &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit kontakt', 'Opravdu chcete odstranit kontakt?','/id-" & dataRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
+                sHtml &= "<td class=""pointer"">"
                 ' The hidden marker appears only when this language's zobrazit value converts to
                 ' the text "False".
                 If dataRow("zobrazit" & _Language) = "False" Then
-                    sNazory &= "<span class=""label label-red""> </span>&nbsp;"
+                    sHtml &= "<span class=""label label-red""> </span>&nbsp;"
                 End If
                 Dim sJmeno As String = Html(dataRow("jmeno" & _Language))
                 ' With no name in the current language, the Czech name is shown instead, styled as
@@ -54,59 +54,59 @@ Public Class Lide_seznam
                     sJmeno = "<span class=""lokalizace-empty"">" & Html(dataRow("jmenocz")) & "</span>"
                 End If
                 If dataRow("titul1" & _Language) <> "" Then
-                    sNazory &= Html(dataRow("titul1" & _Language)) & " "
+                    sHtml &= Html(dataRow("titul1" & _Language)) & " "
                 End If
 
-                sNazory &= sJmeno
+                sHtml &= sJmeno
 
                 If dataRow("titul2" & _Language) <> "" Then
-                    sNazory &= " " & Html(dataRow("titul2" & _Language))
+                    sHtml &= " " & Html(dataRow("titul2" & _Language))
                 End If
-                sNazory &= "</td>"
-                sNazory &= "<td class=""pointer""><a href=""mailto:" & Html(dataRow("email")) & """>" & Html(dataRow("email")) & "</a></td>"
-                sNazory &= "<td class=""pointer"">" & Html(dataRow("telefon")) & "</td>"
-                sNazory &= "<td class=""pointer"">" & Html(dataRow("mobil")) & "</td>"
+                sHtml &= "</td>"
+                sHtml &= "<td class=""pointer""><a href=""mailto:" & Html(dataRow("email")) & """>" & Html(dataRow("email")) & "</a></td>"
+                sHtml &= "<td class=""pointer"">" & Html(dataRow("telefon")) & "</td>"
+                sHtml &= "<td class=""pointer"">" & Html(dataRow("mobil")) & "</td>"
 
-                sNazory &= "<td class=""pointer"">Kontakt</td>"
+                sHtml &= "<td class=""pointer"">Kontakt</td>"
             ElseIf dataRow("typ") = 1 Then
-                sNazory &= "<td class=""item-edit first""><a href=""/id-" & dataRow("id") & "/Lide-nadpis-upravit.html" & """>Upravit</a></td>"
-                sNazory &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit nadpis', 'Opravdu chcete odstranit nadpis?','/id-" & dataRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
+                sHtml &= "<td class=""item-edit first""><a href=""/id-" & dataRow("id") & "/Lide-nadpis-upravit.html" & """>Upravit</a></td>"
+                sHtml &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit nadpis', 'Opravdu chcete odstranit nadpis?','/id-" & dataRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
 
-                sNazory &= "<td class=""pointer"">"
+                sHtml &= "<td class=""pointer"">"
                 If dataRow("zobrazit" & _Language) = "False" Then
-                    sNazory &= "<span class=""label label-red""> </span>&nbsp;"
+                    sHtml &= "<span class=""label label-red""> </span>&nbsp;"
                 End If
                 Dim sNadpis As String = Html(dataRow("nadpis" & _Language))
                 If dataRow("nadpis" & _Language) = "" Then
                     sNadpis = "<span class=""lokalizace-empty"">" & Html(dataRow("nadpiscz")) & "</span>"
                 End If
-                sNazory &= sNadpis & "</td>"
+                sHtml &= sNadpis & "</td>"
                 ' This spans the email, phone and mobile columns, so every row keeps six cells.
-                sNazory &= "<td class=""pointer"" colspan=""3""></td>"
-                sNazory &= "<td class=""pointer"">Nadpis</td>"
+                sHtml &= "<td class=""pointer"" colspan=""3""></td>"
+                sHtml &= "<td class=""pointer"">Nadpis</td>"
             ElseIf dataRow("typ") = 2 Then
-                sNazory &= "<td class=""item-edit first""><a href=""/id-" & dataRow("id") & "/Lide-podnadpis-upravit.html" & """>Upravit</a></td>"
-                sNazory &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit podnadpis', 'Opravdu chcete odstranit podnadpis?','/id-" & dataRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
+                sHtml &= "<td class=""item-edit first""><a href=""/id-" & dataRow("id") & "/Lide-podnadpis-upravit.html" & """>Upravit</a></td>"
+                sHtml &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit podnadpis', 'Opravdu chcete odstranit podnadpis?','/id-" & dataRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
 
-                sNazory &= "<td class=""pointer"">"
+                sHtml &= "<td class=""pointer"">"
                 If dataRow("zobrazit" & _Language) = "False" Then
-                    sNazory &= "<span class=""label label-red""> </span>&nbsp;"
+                    sHtml &= "<span class=""label label-red""> </span>&nbsp;"
                 End If
                 Dim sPodnadpis As String = Html(dataRow("podnadpis" & _Language))
                 If dataRow("podnadpis" & _Language) = "" Then
                     sPodnadpis = "<span class=""lokalizace-empty"">" & Html(dataRow("podnadpiscz")) & "</span>"
                 End If
-                sNazory &= sPodnadpis & "</td>"
-                sNazory &= "<td class=""pointer"" colspan=""3""></td>"
-                sNazory &= "<td class=""pointer"">Podnadpis</td>"
+                sHtml &= sPodnadpis & "</td>"
+                sHtml &= "<td class=""pointer"" colspan=""3""></td>"
+                sHtml &= "<td class=""pointer"">Podnadpis</td>"
 
             End If
-            sNazory &= "</tr>"
+            sHtml &= "</tr>"
         Next
 
 
-        ph.Controls.Add(New LiteralControl(sNazory))
-        sNazory = ""
+        ph.Controls.Add(New LiteralControl(sHtml))
+        sHtml = ""
 
         ' With no records, the table is hidden and a message is shown instead.
         If dt.Rows.Count = 0 Then

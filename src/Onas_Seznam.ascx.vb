@@ -18,8 +18,8 @@ Public Class Onas_Seznam
     End Sub
 
     Sub NacistData()
-        Dim da As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [o-nas].[zaznam] WHERE id = " & Me.sStrankaID, "")
-        Dim dr As DataRow = da.Rows(0)
+        Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM [o-nas].[zaznam] WHERE id = " & Me.sStrankaID, "")
+        Dim dr As DataRow = dt.Rows(0)
         txtNadpis.Text = dr("nadpis" & _Language)
         txtText.Text = dr("text" & _Language)
         If _Language <> "cz" Then
@@ -34,8 +34,8 @@ Public Class Onas_Seznam
 
     Public Sub NacistZaznamy()
         Dim sHtml As String = ""
-        Dim da As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & Me.sTable & " ORDER BY sort", "")
-        For Each dr As DataRow In da.Rows
+        Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & Me.sTable & " ORDER BY sort", "")
+        For Each dr As DataRow In dt.Rows
             sHtml &= "<tr id=""sort" & dr("id") & """>"
             sHtml &= "<td class=""item-edit first""><a href=""/id-" & dr("id") & Me.sAdresaUpravit & """>Upravit</a></td>"
             sHtml &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit článek', 'Opravdu chcete odstranit článek?','/id-" & dr("id") & Me.sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
@@ -53,7 +53,7 @@ Public Class Onas_Seznam
         Next
         ph.Controls.Add(New LiteralControl(sHtml))
         sHtml = ""
-        If da.Rows.Count = 0 Then
+        If dt.Rows.Count = 0 Then
             phTable.Visible = False
             phNoItem.Controls.Add(New LiteralControl("<div class=""noitem"">Není nalezený žádný článek.</div>"))
         End If

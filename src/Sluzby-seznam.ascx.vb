@@ -38,28 +38,28 @@ Public Class Sluzby_Seznam
     End Sub
 
     Sub NacistZaznamy()
-        Dim h As String = ""
+        Dim sHtml As String = ""
 
         Dim objTable As DataTable = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " ORDER BY sort", "")
         For Each objRow As DataRow In objTable.Rows
 
-            h &= "<tr id=""sort" & objRow("id") & """>"
-            h &= "<td class=""item-edit first""><a href=""/id-" & objRow("id") & sAdresaUpravit & """>Upravit</a></td>"
-            h &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit článek', 'Opravdu chcete odstranit článek?','/id-" & objRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
+            sHtml &= "<tr id=""sort" & objRow("id") & """>"
+            sHtml &= "<td class=""item-edit first""><a href=""/id-" & objRow("id") & sAdresaUpravit & """>Upravit</a></td>"
+            sHtml &= "<td class=""item-edit""><a href=""#"" onclick=""ConfirmDelete('Odstranit článek', 'Opravdu chcete odstranit článek?','/id-" & objRow("id") & sAdresaOdstranit & "','','');return false;"">Odstranit</a></td>"
 
-            h &= "<td class=""pointer"">"
+            sHtml &= "<td class=""pointer"">"
 
-            If objRow("zobrazit" & Properties._Language) = "False" Then h &= "<span class=""label label-red""> </span>&nbsp;"
+            If objRow("zobrazit" & Properties._Language) = "False" Then sHtml &= "<span class=""label label-red""> </span>&nbsp;"
             If objRow("nadpis" & Properties._Language) = "" Then
                 objRow("nadpis" & Properties._Language) = "<span class=""lokalizace-empty"">" & objRow("nadpiscz") & "</span>"
             End If
 
-            h &= objRow("nadpis" & Properties._Language) & "</td>"
-            h &= "</tr>"
+            sHtml &= objRow("nadpis" & Properties._Language) & "</td>"
+            sHtml &= "</tr>"
         Next
-        ph.Controls.Add(New LiteralControl(h))
+        ph.Controls.Add(New LiteralControl(sHtml))
 
-        h = ""
+        sHtml = ""
         If objTable.Rows.Count = 0 Then
             phTable.Visible = False
             phNoItem.Controls.Add(New LiteralControl("<div class=""noitem"">Není nalezený žádný článek.</div>"))
