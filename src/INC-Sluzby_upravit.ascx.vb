@@ -138,10 +138,10 @@ Public Class Sluzby_Upravit
             cmdFoto1.UploadedFiles(i).SaveAs(sFotoCestaAbsolutni & "\original" & sPripona)
 
             'vytvoření náhledů
-            Dim i2 As New ZenvoTix.Images.Images
-            i2.SaveFoto(sFotoCestaAbsolutni, sFotoCestaAbsolutni & "\Nahled1", "original" & sPripona, sFotoNazev, 1920, 0, 80, sPripona)
-            i2.SaveFoto(sFotoCestaAbsolutni, sFotoCestaAbsolutni & "\Nahled2", "original" & sPripona, sFotoNazev, 250, 0, 80, sPripona)
-            i2.SaveFoto(sFotoCestaAbsolutni, sFotoCestaAbsolutni & "\Nahled3", "original" & sPripona, sFotoNazev, 600, 0, 80, sPripona)
+            Dim img As New ZenvoTix.Images.Images
+            img.SaveFoto(sFotoCestaAbsolutni, sFotoCestaAbsolutni & "\Nahled1", "original" & sPripona, sFotoNazev, 1920, 0, 80, sPripona)
+            img.SaveFoto(sFotoCestaAbsolutni, sFotoCestaAbsolutni & "\Nahled2", "original" & sPripona, sFotoNazev, 250, 0, 80, sPripona)
+            img.SaveFoto(sFotoCestaAbsolutni, sFotoCestaAbsolutni & "\Nahled3", "original" & sPripona, sFotoNazev, 600, 0, 80, sPripona)
 
             DB.ExecuteCommand("UPDATE " & sTable & " SET foto1nazev = N'" & sFotoNazev.Replace("'", "''") & "', foto1pripona = N'" & sPripona.Replace("'", "''") & "' WHERE id = '" & sID & "'", "")
         Next

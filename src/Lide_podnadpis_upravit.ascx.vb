@@ -50,10 +50,10 @@ Public Class Lide_podnadpis_upravit
             Return
         End If
 
-        Dim dr As DataTable
-        dr = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " WHERE id = '" & sID.Replace("'", "''") & "'", "")
-        If dr.Rows.Count = 0 Then Return
-        With dr.Rows(0)
+        Dim dt As DataTable
+        dt = DB.ExecuteSelectCommand("SELECT * FROM " & sTable & " WHERE id = '" & sID.Replace("'", "''") & "'", "")
+        If dt.Rows.Count = 0 Then Return
+        With dt.Rows(0)
             txtNadpis.Text = .Item("podnadpis" & Properties._Language)
 
             chkIszluty.Checked = .Item("iszluty")
@@ -77,15 +77,15 @@ Public Class Lide_podnadpis_upravit
     Sub UlozitZaznam()
         If sID = "" Then
             Dim iSort As Int16 = 1
-            Dim dr As DataTable = DB.ExecuteSelectCommand("SELECT max(sort) FROM " & sTable, "")
+            Dim dt As DataTable = DB.ExecuteSelectCommand("SELECT max(sort) FROM " & sTable, "")
             Try
-                iSort = dr.Rows(0)(0) + 1
+                iSort = dt.Rows(0)(0) + 1
             Catch ex As Exception
 
             End Try
             DB.ExecuteCommand("INSERT INTO " & sTable & " (typ, sort) VALUES (2, " & iSort & ")", "")
-            dr = DB.ExecuteSelectCommand("SELECT max(id) FROM " & sTable, "")
-            sID = dr.Rows(0)(0)
+            dt = DB.ExecuteSelectCommand("SELECT max(id) FROM " & sTable, "")
+            sID = dt.Rows(0)(0)
         End If
 
         DB.ExecuteCommand("UPDATE " & sTable & " SET podnadpis" & Properties._Language & " = '" & Docs._PrevestTextNaBezpecny(txtNadpis.Text) & "', " &

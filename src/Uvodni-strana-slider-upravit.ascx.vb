@@ -112,8 +112,8 @@ Partial Public Class UvodniStrana_Slider_Upravit
         For n As Int16 = 0 To cmdFoto.UploadedFiles.Count - 1
             sFotoCestaAbsolutni = sZakladAbsolutni
             sFotoCestaRelativni = sZakladRelativni
-            Dim title As ZenvoTix.Document = New ZenvoTix.Document
-            Dim sNazevSouboru As String = title.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(n).FileName), "-")
+            Dim cDocument As ZenvoTix.Document = New ZenvoTix.Document
+            Dim sNazevSouboru As String = cDocument.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(n).FileName), "-")
             Dim sPripona As String = IO.Path.GetExtension(cmdFoto.UploadedFiles(n).FileName)
 
             If bPovolitVerzeFotografii = True Then
