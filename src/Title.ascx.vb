@@ -46,11 +46,11 @@ Public Class Title
                 ' Vpravo aligns the menu to the toggle's right edge.
                 strgOut &= "<div class=""dropdown-menu dropdown-menu-right"">"
             End If
-            Dim arProds As String() = sItems.Split(New Char() {"^"c})
-            For Each product As String In arProds
+            Dim arItems As String() = sItems.Split(New Char() {"^"c})
+            For Each sItem As String In arItems
                 ' A trailing or doubled "^" gives empty entries, and they are skipped.
-                If product = "" Then Continue For
-                Dim Polozka As String() = product.Split(New Char() {";"c})
+                If sItem = "" Then Continue For
+                Dim Polozka As String() = sItem.Split(New Char() {";"c})
                 ' Entries without exactly one ";" are dropped silently, so a label cannot contain
                 ' ";".
                 If Polozka.Length = 2 Then
