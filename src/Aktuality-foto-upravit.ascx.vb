@@ -95,7 +95,7 @@ Public Class Aktuality_foto_upravit
             sFotoCestaRelativni = sZakladRelativni
             Dim doc = New ZenvoTix.Document
             Dim sFileName = doc.OdstranitDiakritiku(IO.Path.GetFileNameWithoutExtension(cmdFoto.UploadedFiles(i).FileName), "-")
-            Dim sFileExtension = CStr(IO.Path.GetExtension(cmdFoto.UploadedFiles(i).FileName))
+            Dim sFileExtension = IO.Path.GetExtension(cmdFoto.UploadedFiles(i).FileName)
 
             Dim objDirectory = New ZenvoTix.DirectoryDelete
             objDirectory.Delete(sFotoCestaAbsolutni)
