@@ -10,15 +10,15 @@ Public Class Foto_umisteni
     ''' </summary>
     Public Sub NaplnitRozbalovaciSeznam(dd As Telerik.Web.UI.RadComboBox)
 
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Na střed", 0))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Levý horní roh", 1))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Nahoru na střed", 2))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Pravý horní roh", 3))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Vlevo na střed", 4))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Vpravo na střed", 5))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Spodní levý roh", 6))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Dolů na střed", 7))
-        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Spodní pravý roh", 8))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Na střed", eFotoUmisteni.Center))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Levý horní roh", eFotoUmisteni.TopLeft))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Nahoru na střed", eFotoUmisteni.TopCenter))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Pravý horní roh", eFotoUmisteni.TopRight))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Vlevo na střed", eFotoUmisteni.CenterLeft))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Vpravo na střed", eFotoUmisteni.CenterRight))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Spodní levý roh", eFotoUmisteni.BottomLeft))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Dolů na střed", eFotoUmisteni.BottomCenter))
+        dd.Items.Add(New Telerik.Web.UI.RadComboBoxItem("Spodní pravý roh", eFotoUmisteni.BottomRight))
     End Sub
 End Class
 
