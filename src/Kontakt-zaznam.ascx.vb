@@ -19,7 +19,6 @@ Public Class Kontakt_zaznam
 
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' 02. 10. 2013 (vlastní eventy)
         Me.cmdSave.Attributes.Add("onclick", "ShowPopInfo('Probíhá ukládání záznamu...');")
 
         ' propadne stránkou
@@ -27,7 +26,7 @@ Public Class Kontakt_zaznam
             NacistData()
         End If
 
-        ' #643 [CMS > Kontakt] Nastaveni focusu
+        ' Nastaveni focusu
         txtNadpis.Focus()
     End Sub
 
@@ -80,8 +79,6 @@ Public Class Kontakt_zaznam
         ' nacteni links
         Call Links.LoadLink(CInt(sID), 0, txtTitle.Text, txtLink.Text, txtHorniMenuText.Text, txtDescription.Text, "")
         '/ nacteni links
-
-        ' -end- nacte data
     End Sub
 
     Public Sub UlozitZaznam()

@@ -9,7 +9,7 @@ Public Class Onas_odstranit
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim sID As String = Request.QueryString("id")
 
-        ' -start- kontrola vstupu
+        ' kontrola vstupu
         If (sID = "") Then Exit Sub
         If (Properties._UserID = "") Then Exit Sub
 
