@@ -17,8 +17,8 @@ Public Class Sluzby_Upravit
     Protected Sub Page_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         cmdSave.Attributes.Add("onclick", "ShowPopInfo('Probíhá ukládání záznamu...');") 'poppup krev aktualizaci
 
-        Dim l As New ZenvoTix.Localize
-        l.RadAsyncUpload(cmdFoto1)
+        Dim loc As New ZenvoTix.Localize
+        loc.RadAsyncUpload(cmdFoto1)
         cmdFoto1.OnClientFilesUploaded = "fUploaded"
         cmdFoto1.AllowedFileExtensions = {".jpg", ".png"}
         cmdFoto1.Width = Unit.Pixel(50)

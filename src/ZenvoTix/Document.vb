@@ -105,20 +105,20 @@ Public Class Document
     
     Public Function OdstranitHTMLzTXT(ByVal str As String) As String
         Dim c As Char
-        Dim retr As String = ""
+        Dim retStr As String = ""
         Dim html As Boolean = False
         For Each c In str
             If c.ToString = "<" Then
                 html = True
             End If
             If Not html Then
-                retr += c.ToString
+                retStr += c.ToString
             End If
             If c.ToString = ">" Then
                 html = False
             End If
         Next
-        Return retr
+        Return retStr
     End Function
     
     Public Function OdstranitFontZHTML(ByVal str As String) As String
